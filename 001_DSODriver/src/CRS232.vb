@@ -1,0 +1,198 @@
+#Region " IMPORTS DECLARATIONS "
+
+Imports System
+Imports System.IO.Ports
+Imports System.Text
+#End Region
+
+#Region " CLASS DECLARATIONS "
+
+''' <summary>
+''' Inherits SerialPort, so the base Open, Close and Read members stay available alongside these.
+''' </summary>
+Public Class CRS232
+    Inherits SerialPort
+
+
+#End Region
+
+#Region " CLASS ENUM PARAMS "
+
+    ''' <summary>
+    ''' The values equal those of System.IO.Ports.StopBits, so a direct cast maps them.
+    ''' </summary>
+    Enum DataStopBit
+        StopBit_1 = 1
+        StopBit_2 = 2
+    End Enum
+
+    ''' <summary>
+    ''' The values equal those of System.IO.Ports.Parity from None through Mark.
+    ''' </summary>
+    Enum DataParity
+        Parity_None = 0
+        Parity_Odd = 1
+        Parity_Even = 2
+        Parity_Mark = 3
+    End Enum
+
+
+#End Region
+
+#Region " CLASS PROPERTIES "
+    Private rxBuf As Byte()
+
+    Public ReadOnly Property InputStreamString As String
+
+        Get
+            ' Code page 1252 maps each byte to one character, so the string length equals the byte
+            ' count.
+            Dim enc As System.Text.Encoding = System.Text.Encoding.GetEncoding(1252)
+            If InputStream IsNot Nothing Then
+                InputStreamString = enc.GetString(InputStream)
+
+            Else
+                ' This stays empty until the first Read allocates rxBuf.
+                InputStreamString = ""
+            End If
+        End Get
+    End Property
+
+    Public Property DataBit() As Int32
+        Get
+        End Get
+        Set(ByVal Value As Int32)
+        End Set
+    End Property
+
+    Public Property StopBit() As Int32
+        Get
+        End Get
+        Set(ByVal Value As Int32)
+        End Set
+    End Property
+
+    Public Property Timeout() As Int32
+        Get
+        End Get
+        Set(ByVal Value As Int32)
+        End Set
+    End Property
+
+    Public Property BufferSize() As Int32
+        Get
+        End Get
+        Set(ByVal Value As Int32)
+        End Set
+    End Property
+
+    Public Property Port() As Int32
+        Get
+            Dim s As String
+
+            s = Me.PortName
+            ' Only the final character of PortName is parsed, e.g. "COM3" gives 3.
+            s = s.Substring((s.Length - 1))
+
+            Port = CInt(s)
+
+        End Get
+        Set(ByVal Value As Int32)
+
+            Me.PortName = ("COM" + Value.ToString())
+
+
+        End Set
+    End Property
+
+    Public ReadOnly Property InputStream() As Byte()
+        Get
+            InputStream = rxBuf
+
+        End Get
+    End Property
+
+    Public Property InBufferCount() As Int32
+        Get
+        End Get
+        Set(ByVal Value As Int32)
+        End Set
+    End Property
+
+    Public Property RxBufferThreshold() As Int32
+        Get
+        End Get
+        Set(ByVal Value As Int32)
+        End Set
+    End Property
+
+#End Region
+
+#Region " CLASS METHODS "
+
+    Public Overloads Function Read(ByVal iRead As Int32) As Int32
+        Dim i As Int32 = 0
+
+        Try
+
+            ' An iRead of 0 gives an empty buffer, so no bytes are read and the result is 0.
+            ReDim rxBuf(iRead - 1)
+
+            Do Until BytesToRead >= iRead
+                i = i + 1
+                Threading.Thread.Sleep(1)
+                ' Gives up after iRead * 1000 sleeps of at least 1 ms each, e.g. 8 bytes wait 8 s
+                ' or more.
+                If i > (iRead * 1000) Then
+                    ReDim rxBuf(0)
+                    Exit Do
+                End If
+            Loop
+
+            If rxBuf.Length > 0 Then
+
+                ' This calls the base SerialPort.Read overload to fill rxBuf.
+                Read(rxBuf, 0, iRead)
+            End If
+
+            Read = rxBuf.Length
+
+        Catch ex As Exception
+            ' Any exception ends here, and the function then returns 0.
+            Dim s As String = ex.Message
+        End Try
+
+    End Function
+
+    Public Function IsPortAvailable(ByVal iPort As Int32) As Boolean
+        Dim s As String
+        Dim bRet As Boolean = False
+        Try
+            For Each s In SerialPort.GetPortNames
+                ' An exact, case-sensitive match, e.g. 4 matches only "COM4".
+                If s.Equals(("COM" & iPort)) Then
+
+                    bRet = True
+
+                End If
+            Next
+
+            IsPortAvailable = bRet
+        Catch
+            ' A failure while listing ports counts as unavailable.
+            IsPortAvailable = False
+        End Try
+
+    End Function
+
+    Public Sub ClearInputBuffer()
+    End Sub
+
+    Public Sub PurgeBuffer()
+        ClearInputBuffer()
+    End Sub
+
+
+#End Region
+
+End Class
