@@ -405,10 +405,10 @@ Public Class CDSO
     End Function
     Public Function ScanDSO(ByVal iPort As Integer) As String
         Dim ret As Integer
+        Dim strReply As String = ""
         Try
             ' Sends *IDN? and collects the reply up to LF. Returns "" when CDHolding is set, when
             ' the reply is a lone "?", or on any exception, which also closes the port.
-            Dim strReply As String = ""
             If moRS232.CDHolding Then
                 Return strReply
             End If
@@ -769,18 +769,17 @@ Public Class CDSO
     Public Function IsPortAvailable(ByVal iPort As Integer) As Boolean
         IsPortAvailable = moRS232.IsPortAvailable(iPort)
     End Function
-    Dim m_mutex As Mutex 'Define mutex
+    Dim m_mutex As New Mutex 'Define mutex
     Private Function Write(ByVal strCmd As String) As Boolean
         ' Opens the port if needed and purges it, so bytes left from an earlier reply cannot be
         ' read as the answer to this command. Failures are swallowed, and the result is always
         ' True.
-        m_mutex = New Mutex
         Try
             If moRS232.IsOpen = False Then
                 Open()
             End If
             moRS232.PurgeBuffer()
-            m_mutex.GetAccessControl()
+            m_mutex.WaitOne()
             moRS232.WriteLine(strCmd)
             log(strCmd)
             m_mutex.ReleaseMutex()

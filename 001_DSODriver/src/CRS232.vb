@@ -60,29 +60,37 @@ Public Class CRS232
 
     Public Property DataBit() As Int32
         Get
+            DataBit = DataBits
         End Get
         Set(ByVal Value As Int32)
+            DataBits = Value
         End Set
     End Property
 
     Public Property StopBit() As Int32
         Get
+            StopBit = StopBits
         End Get
         Set(ByVal Value As Int32)
+            StopBits = CType(Value, StopBits)
         End Set
     End Property
 
     Public Property Timeout() As Int32
         Get
+            Timeout = ReadTimeout
         End Get
         Set(ByVal Value As Int32)
+            ReadTimeout = Value
         End Set
     End Property
 
     Public Property BufferSize() As Int32
         Get
+            BufferSize = ReadBufferSize
         End Get
         Set(ByVal Value As Int32)
+            ReadBufferSize = Value
         End Set
     End Property
 
@@ -114,15 +122,19 @@ Public Class CRS232
 
     Public Property InBufferCount() As Int32
         Get
+            InBufferCount = BytesToRead
         End Get
         Set(ByVal Value As Int32)
+            If Value = 0 Then ClearInputBuffer()
         End Set
     End Property
 
     Public Property RxBufferThreshold() As Int32
         Get
+            RxBufferThreshold = ReceivedBytesThreshold
         End Get
         Set(ByVal Value As Int32)
+            ReceivedBytesThreshold = Value
         End Set
     End Property
 
@@ -177,7 +189,8 @@ Public Class CRS232
                 End If
             Next
 
-            IsPortAvailable = bRet
+            ' Mono lists device paths, never COMn; there Port opens "COMn" in the working directory.
+            IsPortAvailable = bRet Or IO.File.Exists("COM" & iPort)
         Catch
             ' A failure while listing ports counts as unavailable.
             IsPortAvailable = False
@@ -186,6 +199,7 @@ Public Class CRS232
     End Function
 
     Public Sub ClearInputBuffer()
+        If IsOpen Then DiscardInBuffer()
     End Sub
 
     Public Sub PurgeBuffer()

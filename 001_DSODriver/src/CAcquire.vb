@@ -1,0 +1,20 @@
+#Region " IMPORTS DECLARATIONS "
+
+Imports System
+#End Region
+#Region " CLASS DECLARATIONS "
+
+''' <summary>
+''' Acquisition settings of the scope, reached through the CDSO passed in at construction.
+''' </summary>
+Public Class CAcquire
+
+    Private m_dso As CDSO
+
+    Sub New(ByVal dso As CDSO)
+        m_dso = dso
+    End Sub
+
+#End Region
+
+End Class
