@@ -366,16 +366,16 @@ Partial Public Class frmGDS
                     Dim type As DSODriver.CDSO.DSOType
 
 
-                    ' The long-memory reader depends on the model: one reader for the four listed
-                    ' models, one for DSO1204B and a general reader for all others.
+                    ' The long-memory reader depends on the model: one reader for the four 2KA
+                    ' types, one for DSO200 and a general reader for all others.
                     type = g_DSO.getDSOType()
 
-                    If type = DSODriver.CDSO.DSOType.DSO2021A Or _
-                        type = DSODriver.CDSO.DSOType.DSO2201C Or _
-                         type = DSODriver.CDSO.DSOType.DSO2414A Or _
-                         type = DSODriver.CDSO.DSOType.DSO2505A Then
+                    If type = DSODriver.CDSO.DSOType.DSO2KA2H Or _
+                        type = DSODriver.CDSO.DSOType.DSO2KA4H Or _
+                         type = DSODriver.CDSO.DSOType.FW2KA2H Or _
+                         type = DSODriver.CDSO.DSOType.FW2KA4H Then
                         ReadThread = New Threading.Thread(AddressOf Read2KALongData)
-                    ElseIf type = DSODriver.CDSO.DSOType.DSO1204B Then
+                    ElseIf type = DSODriver.CDSO.DSOType.DSO200 Then
                         ReadThread = New Threading.Thread(AddressOf Read200LongData)
                     Else
                         ReadThread = New Threading.Thread(AddressOf ReadLongData)

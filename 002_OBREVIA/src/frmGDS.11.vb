@@ -416,7 +416,7 @@ Partial Public Class frmGDS
             Dim sXML As String
             ' These 2KA model types use the 2KA panel description and layout. All other non-1K
             ' types use the 3K description.
-            If Me.g_DSO.getDSOType() = CDSO.DSOType.DSO2KA_10_4_3_v1_15 Or Me.g_DSO.getDSOType() = CDSO.DSOType.DSO2KA_10_2_2_v1_15 Or Me.g_DSO.getDSOType() = CDSO.DSOType.DSO2KA_10_2_3_v1_09 Or Me.g_DSO.getDSOType() = CDSO.DSOType.DSO2KA_v2_04 Then
+            If Me.g_DSO.getDSOType() = CDSO.DSOType.DSO2KA4H Or Me.g_DSO.getDSOType() = CDSO.DSOType.DSO2KA2H Or Me.g_DSO.getDSOType() = CDSO.DSOType.FW2KA2H Or Me.g_DSO.getDSOType() = CDSO.DSOType.FW2KA4H Then
                 p.X = 0
                 p.Y = -20
                 imgVirtual.Height = 520
@@ -506,7 +506,7 @@ Partial Public Class frmGDS
             p1.Y = pictureDSO.Location.Y + pictureDSO.Height
 
             ' These two 2KA types get the panel image shifted a further 30 pixels left.
-            If Me.g_DSO.getDSOType() = CDSO.DSOType.DSO2KA_10_4_3_v1_15 Or Me.g_DSO.getDSOType() = CDSO.DSOType.DSO2KA_10_2_2_v1_15 Then
+            If Me.g_DSO.getDSOType() = CDSO.DSOType.DSO2KA4H Or Me.g_DSO.getDSOType() = CDSO.DSOType.DSO2KA2H Then
                 p.X = -30
                 p.Y = -30
             Else

@@ -387,9 +387,9 @@ Partial Public Class frmGDS
             If (x >= 590) And (x < 602) Then
                 sVP2KA = "KNOB,CH2_POSITION,1"
             End If
-            ' The CH3 and CH4 knobs and buttons answer only when the type is DSO2014 or DSO2024.
+            ' The CH3 and CH4 knobs and buttons answer only when the type is DSO2KA4H or FW2KA4H.
             ' For other types those pixels stay unmapped.
-            If ((g_DSO.getDSOType = DSOType.DSO2014) Or (g_DSO.getDSOType = DSOType.DSO2024)) Then
+            If ((g_DSO.getDSOType = DSOType.DSO2KA4H) Or (g_DSO.getDSOType = DSOType.FW2KA4H)) Then
                 If (x > 654) And (x < 666) Then
                     sVP2KA = "KNOB,CH3_POSITION,-1"
                 End If
@@ -419,7 +419,7 @@ Partial Public Class frmGDS
             If (x > 574) And (x < 604) Then
                 sVP2KA = "BUTTON,CH2"
             End If
-            If ((g_DSO.getDSOType = DSOType.DSO2014) Or (g_DSO.getDSOType = DSOType.DSO2024)) Then
+            If ((g_DSO.getDSOType = DSOType.DSO2KA4H) Or (g_DSO.getDSOType = DSOType.FW2KA4H)) Then
                 If (x > 650) And (x < 680) Then
                     sVP2KA = "BUTTON,CH3"
                 End If
@@ -459,7 +459,7 @@ Partial Public Class frmGDS
             If (x >= 592) And (x < 610) Then
                 sVP2KA = "KNOB,CH2_VOLT,1"
             End If
-            If ((g_DSO.getDSOType = DSOType.DSO2014) Or (g_DSO.getDSOType = DSOType.DSO2024)) Then
+            If ((g_DSO.getDSOType = DSOType.DSO2KA4H) Or (g_DSO.getDSOType = DSOType.FW2KA4H)) Then
                 If (x > 650) And (x < 668) Then
                     sVP2KA = "KNOB,CH3_VOLT,-1"
                 End If
@@ -538,12 +538,12 @@ Partial Public Class frmGDS
                 sVP2KA = "BUTTON,PRINT"
             End If
         End If
-        If (g_DSO.getDSOType = DSOType.DSO2012) Then
+        If (g_DSO.getDSOType = DSOType.DSO2KA2H) Then
 
         End If
-        ' For DSO2014 and DSO2024 the MATH, REFERENCE and BUS_ONE column sits at x 617..635. All
+        ' For DSO2KA4H and FW2KA4H the MATH, REFERENCE and BUS_ONE column sits at x 617..635. All
         ' other types use x 545..563.
-        If ((g_DSO.getDSOType = DSOType.DSO2014) Or (g_DSO.getDSOType = DSOType.DSO2024)) Then
+        If ((g_DSO.getDSOType = DSOType.DSO2KA4H) Or (g_DSO.getDSOType = DSOType.FW2KA4H)) Then
             If (x > 616) And (x < 636) Then
                 If (y > 228) And (y < 248) Then
                     sVP2KA = "BUTTON,MATH"

@@ -435,6 +435,48 @@ Partial Public Class frmGDS
 
     End Sub
 
+    ''' <summary>
+    ''' The read thread's start on the LA tab: the LA capture into g_LATrace, whose status is the
+    ''' capture's header, and the checked analog channels into g_TraceCollection.
+    ''' </summary>
+    Private Sub ReadLA()
+        Dim dLA(3000000) As Double
+        Dim dData(25000) As Double
+        Dim iLen, i As Integer
+        Dim cbLACH() As CheckBox = {cbLACH1, cbLACH2, cbLACH3, cbLACH4}
+        Try
+            g_DSO.Open(g_iSelectDSO)
+            iLen = g_DSO.ReadLA(dLA, cbLongMem.Checked)
+            If iLen > 0 Then
+                g_LATrace = New CTrace(iLen, 0, 0, 0, g_DSO.CHStatus, dLA)
+                g_NumOfLA = g_LATrace.ReadStatusInfo("Display").Length
+            End If
+            For i = 0 To 3
+                If cbLACH(i).Visible And cbLACH(i).Checked Then
+                    iLen = g_DSO.ReadData((i + 1).ToString, dData)
+                    If iLen > 0 Then
+                        g_TraceCollection.Add(New CTrace(iLen, iLen, 0, g_DSO.ReadCHPos((i + 1).ToString), g_DSO.CHStatus, dData))
+                    End If
+                    SetLMProgress((i + 1).ToString, 100)
+                End If
+            Next
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+        Finally
+            g_DSO.Close()
+            pbRead.Enabled = True
+            pbSave.Enabled = True
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' pbLA lies over pBarLA, the bar of the LA read's progress: before a read it gives way to it.
+    ''' </summary>
+    Private Sub pbLA_Click(ByVal sender As Object, ByVal e As EventArgs) Handles pbLA.Click
+        pBarLA.Value = 0
+        pbLA.Visible = False
+    End Sub
+
     Private Sub DrawLAMenuItems()
         Dim i, j As Integer
         Dim sDisp As String
@@ -562,6 +604,17 @@ Partial Public Class frmGDS
         pbCursor.Enabled = True
         pbOriginal.Enabled = True
         pbRange.Enabled = True
+    End Sub
+
+    ''' <summary>
+    ''' Makes channel iCH (1 to 4) the current long-memory channel: its Y axis and the X axis show.
+    ''' </summary>
+    Private Sub SelectLM(ByVal iCH As Integer)
+        Dim i As Integer
+        For i = 0 To waveLongMemory.YAxes.Count - 1
+            waveLongMemory.YAxes(i).Visible = (i = iCH - 1)
+        Next
+        waveLongMemory.XAxes(0).Visible = True
     End Sub
 #End Region
 

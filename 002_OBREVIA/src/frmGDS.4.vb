@@ -415,35 +415,35 @@ Partial Public Class frmGDS
                     ' that set's generic picture.
                     If g_DSO.manufacture = "CYDAREL" Then
 
-                        If g_DSO.getDSOType = DSODriver.CDSO.DSOType.GDS_3K2H Then
+                        If g_DSO.getDSOType = DSODriver.CDSO.DSOType.DSO3K2H Then
                             imgVirtual.Image = My.Resources.GDS_3K2H
-                        ElseIf g_DSO.getDSOType = DSODriver.CDSO.DSOType.GDS_3K4H Then
+                        ElseIf g_DSO.getDSOType = DSODriver.CDSO.DSOType.DSO3K4H Then
                             imgVirtual.Image = My.Resources.GDS_3K4H
-                        ElseIf g_DSO.getDSOType = DSODriver.CDSO.DSOType.GDS_1KAU Or g_DSO.getDSOType = DSODriver.CDSO.DSOType.GDS_ADS_1KAU Then
+                        ElseIf g_DSO.getDSOType = DSODriver.CDSO.DSOType.DSO1KAU Or g_DSO.getDSOType = DSODriver.CDSO.DSOType.FW1KAU Then
                             imgVirtual.Image = My.Resources.GDS_1KAU
-                        ElseIf g_DSO.getDSOType = DSODriver.CDSO.DSOType.GDS_2KA2H Then
+                        ElseIf g_DSO.getDSOType = DSODriver.CDSO.DSOType.DSO2KA2H Then
                             imgVirtual.Image = My.Resources.GDS_2KA2H
 
-                        ElseIf g_DSO.getDSOType = DSODriver.CDSO.DSOType.GDS_2KA4H Then
+                        ElseIf g_DSO.getDSOType = DSODriver.CDSO.DSOType.DSO2KA4H Then
                             imgVirtual.Image = My.Resources.GDS_2KA4H
                         Else
                             imgVirtual.Image = My.Resources.GDS
                         End If
 
                     ElseIf g_DSO.manufacture = "NF" Then
-                        If g_DSO.getDSOType = DSODriver.CDSO.DSOType.GDS_3K2H Then
+                        If g_DSO.getDSOType = DSODriver.CDSO.DSOType.DSO3K2H Then
                             imgVirtual.Image = My.Resources.NF_3K2H
-                        ElseIf g_DSO.getDSOType = DSODriver.CDSO.DSOType.GDS_3K4H Then
+                        ElseIf g_DSO.getDSOType = DSODriver.CDSO.DSOType.DSO3K4H Then
                             imgVirtual.Image = My.Resources.NF_3K4H
-                        ElseIf g_DSO.getDSOType = DSODriver.CDSO.DSOType.NF_3K2H Then
+                        ElseIf g_DSO.getDSOType = DSODriver.CDSO.DSOType.NF3K2H Then
                             imgVirtual.Image = My.Resources.NF_3K2H
-                        ElseIf g_DSO.getDSOType = DSODriver.CDSO.DSOType.NF_3K4H Then
+                        ElseIf g_DSO.getDSOType = DSODriver.CDSO.DSOType.NF3K4H Then
                             imgVirtual.Image = My.Resources.NF_3K4H
-                        ElseIf g_DSO.getDSOType = DSODriver.CDSO.DSOType.NF_1KAU Then
+                        ElseIf g_DSO.getDSOType = DSODriver.CDSO.DSOType.FW1KAU Then
                             imgVirtual.Image = My.Resources.Freewave_1KAU
-                        ElseIf g_DSO.getDSOType = DSODriver.CDSO.DSOType.GDS_2KA2H Then
+                        ElseIf g_DSO.getDSOType = DSODriver.CDSO.DSOType.DSO2KA2H Then
                             imgVirtual.Image = My.Resources.GDS28X2
-                        ElseIf g_DSO.getDSOType = DSODriver.CDSO.DSOType.GDS_2KA4H Then
+                        ElseIf g_DSO.getDSOType = DSODriver.CDSO.DSOType.DSO2KA4H Then
                             imgVirtual.Image = My.Resources.GDS28X4
                         Else
                             imgVirtual.Image = My.Resources.Freewave
@@ -451,7 +451,7 @@ Partial Public Class frmGDS
                     ElseIf g_DSO.manufacture = "NORRIRIX" Then
 
 
-                        If g_DSO.getDSOType = DSODriver.CDSO.DSOType.DCS_9700 Then
+                        If g_DSO.getDSOType = DSODriver.CDSO.DSOType.FW2KA4H Then
                             imgVirtual.Image = My.Resources.DCS9700
 
                         Else
@@ -461,23 +461,23 @@ Partial Public Class frmGDS
 
 
                     Else
-                        If g_DSO.getDSOType = DSODriver.CDSO.DSOType.Freewave_3K2H Then
+                        If g_DSO.getDSOType = DSODriver.CDSO.DSOType.FW3K2H Then
                             imgVirtual.Image = My.Resources.Freewave_3K2H
-                        ElseIf g_DSO.getDSOType = DSODriver.CDSO.DSOType.GDS_3K4H Then
+                        ElseIf g_DSO.getDSOType = DSODriver.CDSO.DSOType.DSO3K4H Then
                             imgVirtual.Image = My.Resources.Freewave_3K4H
 
-                        ElseIf g_DSO.getDSOType = DSODriver.CDSO.DSOType.Freewave_1KAU Then
+                        ElseIf g_DSO.getDSOType = DSODriver.CDSO.DSOType.FW1KAU Then
                             imgVirtual.Image = My.Resources.Freewave_1KAU
 
-                        ElseIf g_DSO.getDSOType = DSODriver.CDSO.DSOType.NF_1KAU Then
+                        ElseIf g_DSO.getDSOType = DSODriver.CDSO.DSOType.FW1KAU Then
                             imgVirtual.Image = My.Resources.Freewave_1KAU
                         Else
                             imgVirtual.Image = My.Resources.Freewave
                         End If
                     End If
 
-                    ' The orientation choice is shown only for Freewave_3K4H.
-                    If g_DSO.getDSOType = DSODriver.CDSO.DSOType.Freewave_3K4H Then
+                    ' The orientation choice is shown only for DSO200, the type that rotates.
+                    If g_DSO.getDSOType = DSODriver.CDSO.DSOType.DSO200 Then
                         rbLandscape.Visible = True
                         rbPortrait.Visible = True
                     Else
@@ -562,9 +562,9 @@ Partial Public Class frmGDS
                     pbPrint.Enabled = False
                     pbScreen.Enabled = False
                     pbScreen.Enabled = False
-                    ' Only GDS_2KA4H and DCS_9700 get channel 3 and 4 controls. For other models
+                    ' Only DSO2KA4H and FW2KA4H get channel 3 and 4 controls. For other models
                     ' they are hidden, so they do not stay visible from an earlier instrument.
-                    If g_DSO.getDSOType = DSODriver.CDSO.DSOType.GDS_2KA4H Or g_DSO.getDSOType = DSODriver.CDSO.DSOType.DCS_9700 Then
+                    If g_DSO.getDSOType = DSODriver.CDSO.DSOType.DSO2KA4H Or g_DSO.getDSOType = DSODriver.CDSO.DSOType.FW2KA4H Then
                         cbLMCH3.Visible = True
                         cbLMCH4.Visible = True
                         pBarLMCH3.Visible = True
@@ -601,7 +601,7 @@ Partial Public Class frmGDS
                         pbSave.Enabled = False
                         pbPrint.Enabled = False
                         pbScreen.Enabled = False
-                        If g_DSO.getDSOType = DSODriver.CDSO.DSOType.GDS_2KA4H Or g_DSO.getDSOType = DSODriver.CDSO.DSOType.DCS_9700 Then
+                        If g_DSO.getDSOType = DSODriver.CDSO.DSOType.DSO2KA4H Or g_DSO.getDSOType = DSODriver.CDSO.DSOType.FW2KA4H Then
                             cbLACH3.Visible = True
                             cbLACH4.Visible = True
                             pBarLACH3.Visible = True
