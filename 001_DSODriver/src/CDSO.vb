@@ -470,7 +470,7 @@ Public Class CDSO
             regPID = reg.OpenSubKey(VID)
             sPIDS = regPID.GetSubKeyNames()
             For Each sPID In sPIDS
-                If sPID = strSerialNo Then
+                If sPID.Equals(strSerialNo, StringComparison.OrdinalIgnoreCase) Then
                     ' With m_WindowsVersion 8 the name match alone counts. Otherwise a "Control"
                     ' subkey must also exist.
                     If m_WindowsVersion = 8 Then
@@ -479,7 +479,7 @@ Public Class CDSO
                     regDevice = regPID.OpenSubKey(sPID)
                     sDevices = regDevice.GetSubKeyNames()
                     For Each sDevice In sDevices
-                        If sDevice = "Control" Then
+                        If sDevice.Equals("Control", StringComparison.OrdinalIgnoreCase) Then
                             'got the name of com port
                             bOK = True
                         End If
@@ -519,13 +519,13 @@ Public Class CDSO
                 regDevice = regPID.OpenSubKey(sPID)
                 sDevices = regDevice.GetSubKeyNames()
                 For Each sDevice In sDevices
-                    If sDevice = "Control" Then  'got the name of com port
+                    If sDevice.Equals("Control", StringComparison.OrdinalIgnoreCase) Then  'got the name of com port
                         bFound = True
                     End If
                 Next
                 If bFound Then
                     For Each sDevice In sDevices
-                        If sDevice = "Device Parameters" Then
+                        If sDevice.Equals("Device Parameters", StringComparison.OrdinalIgnoreCase) Then
                             regDevice = regDevice.OpenSubKey(sDevice)
                             strName = regDevice.GetValue("PortName").ToString
                             ' "COM12" gives 12. A name not in COMn form throws, and the ports
@@ -1469,7 +1469,7 @@ Found:
                 End If
             End While
 
-            iData = sRead.Length - 1
+            iData = sRead.Length
             iPos = CInt(sRead.Length - iLen - 1)
             If iPos < 0 Then
                 For i = iData To iLen - 1
@@ -1812,7 +1812,6 @@ Found:
                         bData(i + j) = bRead(j)
                     Next
                     i = i + iCount
-                    moRS232.ClearInputBuffer()
                     ' Percent of the block received: 1000000 of 4000000 bytes reports 25.
                     RaiseEvent ReadDataEvent(i * 100 / m_iDataLen, sCH)
                     System.Threading.Thread.Sleep(100)

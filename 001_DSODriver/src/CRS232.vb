@@ -134,7 +134,11 @@ Public Class CRS232
             RxBufferThreshold = ReceivedBytesThreshold
         End Get
         Set(ByVal Value As Int32)
-            ReceivedBytesThreshold = Value
+            Try
+                ReceivedBytesThreshold = Value
+            Catch ex As NotImplementedException
+                ' Mono's SerialPort has no threshold; reads poll BytesToRead anyway.
+            End Try
         End Set
     End Property
 

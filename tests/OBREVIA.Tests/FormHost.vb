@@ -1,0 +1,88 @@
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Runs frmGDS as the program does, on a UI thread of its own, with the scope stand-in on COM3 in
+''' the working directory when a personality is given. Tests act on the form through Invoke, as a
+''' user would through its controls.
+''' </summary>
+Public NotInheritable Class FormHost
+    Implements IDisposable
+
+    Public Form As frmGDS
+    Public Scope As ScopeSim.Scope
+    Private m_thread As Thread
+
+    Public Sub New(Optional ByVal personality As String = Nothing)
+        If personality IsNot Nothing Then
+            Scope = New ScopeSim.Scope(personality, "COM3", Environment.CurrentDirectory)
+            Scope.Verbose = False
+            Scope.Start()
+        End If
+        Dim shown As New ManualResetEventSlim
+        m_thread = New Thread(Sub()
+                                  Form = New frmGDS
+                                  AddHandler Form.Shown, Sub() shown.Set()
+                                  Application.Run(Form)
+                              End Sub)
+        m_thread.SetApartmentState(ApartmentState.STA)
+        m_thread.IsBackground = True
+        m_thread.Start()
+        If Not shown.Wait(60000) Then Throw New TimeoutException("frmGDS was not shown")
+    End Sub
+
+    Public Function Ui(Of T)(ByVal f As Func(Of T)) As T
+        Return CType(Form.Invoke(f), T)
+    End Function
+
+    Public Sub Ui(ByVal a As Action)
+        Form.Invoke(a)
+    End Sub
+
+    ''' <summary>Clicks a control and waits for its handler.</summary>
+    Public Sub Click(ByVal b As Button)
+        Ui(Sub() b.PerformClick())
+    End Sub
+
+    ''' <summary>Clicks a control whose handler opens a modal dialog, without waiting for it.</summary>
+    Public Sub ClickAsync(ByVal b As Button)
+        Form.BeginInvoke(New Action(Sub() b.PerformClick()))
+    End Sub
+
+    Public Shared Sub WaitFor(ByVal cond As Func(Of Boolean), Optional ByVal seconds As Integer = 30)
+        Dim t As Date = Now.AddSeconds(seconds)
+        Do Until cond()
+            If Now > t Then Throw New TimeoutException("condition not met in " & seconds & " s")
+            Thread.Sleep(50)
+        Loop
+    End Sub
+
+    ''' <summary>Waits for an open form of type T (a dialog the program shows) and returns it.</summary>
+    Public Function Dialog(Of T As Form)(Optional ByVal seconds As Integer = 30) As T
+        Dim found As T = Nothing
+        WaitFor(Function()
+                    found = Ui(Function() Application.OpenForms.OfType(Of T)().FirstOrDefault())
+                    Return found IsNot Nothing
+                End Function, seconds)
+        Return found
+    End Function
+
+    ''' <summary>Scans for scopes as a user does, and waits for the list to fill.</summary>
+    Public Sub Scan()
+        Click(Form.pbScan)
+    End Sub
+
+    Public Sub SelectTab(ByVal index As Integer)
+        Ui(Sub() Form.tabDSO.SelectedIndex = index)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Try
+            If Not Form.IsDisposed Then Form.BeginInvoke(New Action(Sub() Form.Close()))
+            m_thread.Join(30000)
+        Finally
+            If Scope IsNot Nothing Then Scope.Dispose()
+        End Try
+    End Sub
+End Class
