@@ -134,8 +134,8 @@ Public Class CTrace
         Dim tmp As String
 
         idxDelim = sRead.IndexOf("Waveform Data")
-        ' Keeps the marker and the one character after it; the sample text starts one character
-        ' later still.
+        ' Keeps the marker and the one character after it; the sample text starts on the next
+        ' line, whether the marker line ends in "," CRLF (1K status) or in CRLF alone (3K, 2KA).
         m_strStatus = sRead.Substring(0, idxDelim + 14) 'save trace status info
 
         m_iSourceDataLen = ReadStatusInfo("Memory Length")
@@ -145,7 +145,7 @@ Public Class CTrace
         m_iSourcePos = m_iPos
 
         Dim sTrace, sTmp, sLine As String
-        sTrace = sRead.Substring(idxDelim + 15, sRead.Length - idxDelim - 15)
+        sTrace = sRead.Substring(sRead.IndexOf(vbLf, idxDelim) + 1)
         startData = sTrace.IndexOf(",")
         lenTraceHdr = sTrace.IndexOf(vbCrLf)
         Dim r As System.IO.StringReader = New System.IO.StringReader(sTrace)
