@@ -73,6 +73,29 @@ Public NotInheritable Class FormHost
         Click(Form.pbScan)
     End Sub
 
+    ''' <summary>
+    ''' Waits for the open or save file dialog, types path as its file name and accepts it. Preset
+    ''' the dialog's InitialDirectory to an existing folder: Mono's dialog opens in the last folder
+    ''' any program used, and if that is gone its accept button shows a message box instead.
+    ''' </summary>
+    Public Sub AcceptFileDialog(ByVal path As String)
+        WaitFor(Function() Ui(Function()
+                                  Dim dlg As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogForm" AndAlso f.Visible)
+                                  If dlg Is Nothing Then Return False
+                                  Dim box As ComboBox = Nothing
+                                  Dim find As Action(Of Control) = Sub(c)
+                                                                       For Each k As Control In c.Controls
+                                                                           If TypeOf k Is ComboBox AndAlso CType(k, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then box = CType(k, ComboBox)
+                                                                           find(k)
+                                                                       Next
+                                                                   End Sub
+                                  find(dlg)
+                                  box.Text = path
+                                  CType(dlg.AcceptButton, Button).PerformClick()
+                                  Return True
+                              End Function))
+    End Sub
+
     Public Sub SelectTab(ByVal index As Integer)
         Ui(Sub() Form.tabDSO.SelectedIndex = index)
     End Sub
