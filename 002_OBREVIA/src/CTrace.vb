@@ -145,7 +145,9 @@ Public Class CTrace
         m_iSourcePos = m_iPos
 
         Dim sTrace, sTmp, sLine As String
-        sTrace = sRead.Substring(idxDelim + 15, sRead.Length - idxDelim - 15)
+        ' A marker written as "Waveform Data," leaves the LF of its line end here: it is dropped, or
+        ' it would count as the first sample.
+        sTrace = sRead.Substring(idxDelim + 15, sRead.Length - idxDelim - 15).TrimStart(ControlChars.Lf)
         startData = sTrace.IndexOf(",")
         lenTraceHdr = sTrace.IndexOf(vbCrLf)
         Dim r As System.IO.StringReader = New System.IO.StringReader(sTrace)

@@ -616,6 +616,23 @@ Partial Public Class frmGDS
         Next
         waveLongMemory.XAxes(0).Visible = True
     End Sub
+
+    ' The channel buttons beside the progress bars (coloured by PlotLMCH) select their channel.
+    Private Sub pbLMCH1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles pbLMCH1.Click
+        SelectLM(1)
+    End Sub
+
+    Private Sub pbLMCH2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles pbLMCH2.Click
+        SelectLM(2)
+    End Sub
+
+    Private Sub pbLMCH3_Click(ByVal sender As Object, ByVal e As EventArgs) Handles pbLMCH3.Click
+        SelectLM(3)
+    End Sub
+
+    Private Sub pbLMCH4_Click(ByVal sender As Object, ByVal e As EventArgs) Handles pbLMCH4.Click
+        SelectLM(4)
+    End Sub
 #End Region
 
 #Region "Long memory graph UI operation"

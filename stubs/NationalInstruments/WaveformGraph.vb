@@ -334,16 +334,17 @@ Namespace NationalInstruments.UI.WindowsForms
                     g.DrawRectangle(pen, area.Left, area.Top, area.Width - 1, area.Height - 1)
                 End Using
 
+                ' The strips of the axes laid out above, though a worker thread may have hidden or shown one since.
                 Dim stripRight As Integer = area.Left
                 For Each a As YAxis In YAxes
-                    If a.Visible Then
+                    If yWidths.ContainsKey(a) Then
                         DrawYStrip(g, a, area, stripRight, yWidths(a), fontHeight)
                         stripRight -= yWidths(a)
                     End If
                 Next
                 Dim stripTop As Integer = area.Bottom
                 For Each a As XAxis In XAxes
-                    If a.Visible Then
+                    If xHeights.ContainsKey(a) Then
                         DrawXStrip(g, a, area, stripTop)
                         stripTop += xHeights(a)
                     End If

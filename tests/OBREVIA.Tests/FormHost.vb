@@ -68,6 +68,24 @@ Public NotInheritable Class FormHost
         Return found
     End Function
 
+    ''' <summary>
+    ''' Waits for the program's open or save file dialog, types path as its file name and accepts it.
+    ''' Mono's dialog refuses while its folder (~/Desktop by default) is missing: set its InitialDirectory first.
+    ''' </summary>
+    Public Sub AcceptFileDialog(ByVal path As String)
+        Dim dlg As Form = Nothing
+        WaitFor(Function()
+                    dlg = Ui(Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogForm"))
+                    Return dlg IsNot Nothing
+                End Function)
+        Ui(Sub()
+               For Each c As Control In dlg.Controls
+                   If c.GetType() Is GetType(ComboBox) AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then c.Text = path
+               Next
+               CType(dlg.AcceptButton, Button).PerformClick()
+           End Sub)
+    End Sub
+
     ''' <summary>Scans for scopes as a user does, and waits for the list to fill.</summary>
     Public Sub Scan()
         Click(Form.pbScan)
