@@ -295,7 +295,9 @@ Partial Public Class frmGDS
 
         ' Positions are stored as one comma-separated string. Each entry is later converted to
         ' Integer, so a non-numeric entry throws InvalidCastException.
-        sVals = Split(formatter.Deserialize(File.Open(sFilePath, FileMode.Open)), ",")
+        Using fs As FileStream = File.Open(sFilePath, FileMode.Open)
+            sVals = Split(formatter.Deserialize(fs), ",")
+        End Using
         Return sVals
     End Function
 
@@ -310,7 +312,9 @@ Partial Public Class frmGDS
         Next
         str1 = str1 & sLAs(sLAs.Length - 1)
 
-        formatter.Serialize(File.Open(Application.StartupPath & "\LA.dat", FileMode.Open), str1)
+        Using fs As FileStream = File.Open(Application.StartupPath & "\LA.dat", FileMode.Open)
+            formatter.Serialize(fs, str1)
+        End Using
     End Sub
 
     Private Function ReadLAPos(ByVal la As Integer) As String
@@ -320,7 +324,9 @@ Partial Public Class frmGDS
         Dim sVals(16) As String
         sFilePath = Application.StartupPath & "\LA.dat"
 
-        sVals = Split(formatter.Deserialize(File.Open(sFilePath, FileMode.Open)), ",")
+        Using fs As FileStream = File.Open(sFilePath, FileMode.Open)
+            sVals = Split(formatter.Deserialize(fs), ",")
+        End Using
         ' Throws IndexOutOfRangeException when la is not below the number of stored entries.
         Return sVals(la)
     End Function
@@ -378,7 +384,7 @@ Partial Public Class frmGDS
                     dblData(i) = (dblData(i) * 4 - 90 + iPos)
                     dblData(i) = dblData(i) * dblDivision / 25
                 Next i
-                waveLA.Plots.Item(j).PlotY(dblData, xMin, dblSamplePeriod)
+                waveLA.Plots.Item(j).PlotY(dblData, 0, iLALen + 1, xMin, dblSamplePeriod)
                 waveLA.Plots.Item(j).Visible = True
                 waveLA.Refresh()
 
@@ -427,7 +433,7 @@ Partial Public Class frmGDS
             ' the buffer.
             dblSignalLAData(iLALen) = dblSignalLAData(iLALen - 1)
 
-            waveLA.Plots(iLA).PlotY(dblSignalLAData, xMin, dblSamplePeriod)
+            waveLA.Plots(iLA).PlotY(dblSignalLAData, 0, iLALen + 1, xMin, dblSamplePeriod)
             waveLA.Plots.Item(iLA).Visible = True
             DrawLACustomDivision(iLA, iPos)
         End If
@@ -437,25 +443,31 @@ Partial Public Class frmGDS
 
     ''' <summary>
     ''' The read thread's start on the LA tab: the LA capture into g_LATrace, whose status is the
-    ''' capture's header, and the checked analog channels into g_TraceCollection.
+    ''' capture's header, and the checked analog channels into g_TraceCollection and onto waveLA's
+    ''' analog plots.
     ''' </summary>
     Private Sub ReadLA()
         Dim dLA(3000000) As Double
         Dim dData(25000) As Double
         Dim iLen, i As Integer
+        Dim trace As CTrace
         Dim cbLACH() As CheckBox = {cbLACH1, cbLACH2, cbLACH3, cbLACH4}
         Try
             g_DSO.Open(g_iSelectDSO)
             iLen = g_DSO.ReadLA(dLA, cbLongMem.Checked)
             If iLen > 0 Then
-                g_LATrace = New CTrace(iLen, 0, 0, 0, g_DSO.CHStatus, dLA)
+                ' The driver repeats the last sample after the record; the trace keeps it, as
+                ' PlotAllLA plots Memory Length + 1 points.
+                g_LATrace = New CTrace(iLen + 1, 0, 0, 0, g_DSO.CHStatus, dLA)
                 g_NumOfLA = g_LATrace.ReadStatusInfo("Display").Length
             End If
             For i = 0 To 3
                 If cbLACH(i).Visible And cbLACH(i).Checked Then
                     iLen = g_DSO.ReadData((i + 1).ToString, dData)
                     If iLen > 0 Then
-                        g_TraceCollection.Add(New CTrace(iLen, iLen, 0, g_DSO.ReadCHPos((i + 1).ToString), g_DSO.CHStatus, dData))
+                        trace = New CTrace(iLen, iLen, 0, g_DSO.ReadCHPos((i + 1).ToString), g_DSO.CHStatus, dData)
+                        g_TraceCollection.Add(trace)
+                        PlotLAAnalog(trace)
                     End If
                     SetLMProgress((i + 1).ToString, 100)
                 End If
@@ -470,11 +482,110 @@ Partial Public Class frmGDS
     End Sub
 
     ''' <summary>
-    ''' pbLA lies over pBarLA, the bar of the LA read's progress: before a read it gives way to it.
+    ''' Plots an analog trace of the LA tab on waveLA's plot of its source (CH1 to CH4), on the
+    ''' same time axis as the LA channels and raised by the trace's position. The record of Memory
+    ''' Length samples is centred on the horizontal position; an imported trace may hold fewer.
+    ''' </summary>
+    Private Sub PlotLAAnalog(ByVal trace As CTrace)
+        Dim plotCH() As WaveformPlot = {plotCH1, plotCH2, plotCH3, plotCH4}
+        Dim iLen As Integer = trace.ReadStatusInfo("Memory Length")
+        Dim dblSamplePeriod As Double = trace.ReadStatusInfo("Sampling Period")
+        Dim dblHPos As Double = trace.ReadStatusInfo("Horizontal Position")
+        Dim dblData(trace.SourceDataLen - 1) As Double
+        Dim i As Integer
+        For i = 0 To trace.SourceDataLen - 1
+            dblData(i) = trace.m_dSource(i) + trace.Pos
+        Next
+        i = CInt(trace.ReadStatusInfo("Source").Remove(0, 2)) - 1
+        plotCH(i).PlotY(dblData, -1 * (iLen * dblSamplePeriod / 2) + dblHPos, dblSamplePeriod)
+        plotCH(i).Visible = True
+    End Sub
+
+    ''' <summary>
+    ''' pbLA lies over pBarLA, the bar of the LA read's progress: before a read it gives way to it,
+    ''' and so do the buttons over the bars of the analog channels the read takes.
     ''' </summary>
     Private Sub pbLA_Click(ByVal sender As Object, ByVal e As EventArgs) Handles pbLA.Click
+        Dim cbLACH() As CheckBox = {cbLACH1, cbLACH2, cbLACH3, cbLACH4}
+        Dim pbLACH() As Button = {pbLACH1, pbLACH2, pbLACH3, pbLACH4}
         pBarLA.Value = 0
         pbLA.Visible = False
+        For i As Integer = 0 To 3
+            If cbLACH(i).Visible And cbLACH(i).Checked Then pbLACH_Click(pbLACH(i), e)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' pbLACHn lies over pBarLACHn, the bar of analog channel n's read: it gives way to it.
+    ''' </summary>
+    Private Sub pbLACH_Click(ByVal sender As Object, ByVal e As EventArgs) Handles pbLACH1.Click, pbLACH2.Click, pbLACH3.Click, pbLACH4.Click
+        Dim pbLACH() As Button = {pbLACH1, pbLACH2, pbLACH3, pbLACH4}
+        Dim pBarLACH() As ProgressBar = {pBarLACH1, pBarLACH2, pBarLACH3, pBarLACH4}
+        Dim i As Integer = Array.IndexOf(pbLACH, sender)
+        pBarLACH(i).Value = 0
+        pbLACH(i).Visible = False
+    End Sub
+
+    ''' <summary>
+    ''' The LA channel tbLA moves: the one checked in cmLA (miLA0 at first).
+    ''' </summary>
+    Private Function SelectedLA() As Integer
+        Dim i As Integer
+        For i = 0 To 15
+            If CType(cmLA.Items(i), ToolStripMenuItem).Checked Then Return i
+        Next
+        Return 0
+    End Function
+
+    ''' <summary>
+    ''' Choosing a channel in cmLA makes it the one tbLA moves; the trackbar goes to its baseline.
+    ''' </summary>
+    Private Sub miLA_Click(ByVal sender As Object, ByVal e As EventArgs) Handles miLA0.Click, miLA1.Click, miLA2.Click, miLA3.Click, miLA4.Click, miLA5.Click, miLA6.Click, miLA7.Click, miLA8.Click, miLA9.Click, miLA10.Click, miLA11.Click, miLA12.Click, miLA13.Click, miLA14.Click, miLA15.Click
+        Dim i As Integer
+        For i = 0 To 15
+            CType(cmLA.Items(i), ToolStripMenuItem).Checked = (cmLA.Items(i) Is sender)
+        Next
+        tbLA.Value = g_LAPos(SelectedLA()) - 90
+    End Sub
+
+    ''' <summary>
+    ''' Moving tbLA moves the chosen channel: its position is kept in LA.dat and the channels are
+    ''' drawn again with the positions there.
+    ''' </summary>
+    Private Sub tbLA_Scroll(ByVal sender As Object, ByVal e As EventArgs) Handles tbLA.Scroll
+        If g_LATrace Is Nothing Then Exit Sub
+        Dim iLA As Integer = SelectedLA()
+        g_LAPos(iLA) = (tbLA.Value + 90).ToString
+        WriteLAPos(g_LAPos)
+        PlotLACH2(g_LATrace, iLA)
+    End Sub
+
+    ' The LA toolbar, laid out as the long-memory one: Button2 zooms, Button5 pans, pbLACursor
+    ' drags the cursor and Button3 shows the original view.
+    Private Sub Button2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button2.Click
+        waveLA.InteractionModeDefault = CType(1, GraphDefaultInteractionMode)
+    End Sub
+
+    Private Sub Button5_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button5.Click
+        waveLA.InteractionModeDefault = CType(6, GraphDefaultInteractionMode)
+    End Sub
+
+    Private Sub pbLACursor_Click(ByVal sender As Object, ByVal e As EventArgs) Handles pbLACursor.Click
+        waveLA.InteractionModeDefault = CType(0, GraphDefaultInteractionMode)
+        ' The cursor goes to the middle of the x range in view.
+        If Not g_LATrace Is Nothing Then
+            curLA.XPosition = (XLA.Range.Minimum + XLA.Range.Maximum) / 2
+            curLA.Visible = True
+        End If
+    End Sub
+
+    Private Sub Button3_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button3.Click
+        If g_LATrace Is Nothing Then Exit Sub
+        ' Replotting resets the x range; the y axes go back to their fixed -100 to 100.
+        For i As Integer = 0 To waveLA.YAxes.Count - 1
+            waveLA.YAxes(i).Range = New Range(-100, 100)
+        Next
+        PlotLACH2(g_LATrace, SelectedLA())
     End Sub
 
     Private Sub DrawLAMenuItems()
@@ -507,10 +618,12 @@ Partial Public Class frmGDS
     Private Sub PlotLACH()
         g_LAPos = ReadLAPos()
         PlotAllLA(g_LATrace)
+        ' The axis shows the channels' label marks.
+        YLA.Visible = True
         DrawLAMenuItems()
-        ' The trackbar uses the same -90 offset as the baseline marks, so it starts at the first
-        ' channel's baseline.
-        tbLA.Value = g_LAPos(0) - 90
+        ' The trackbar uses the same -90 offset as the baseline marks, so it starts at the
+        ' baseline of the channel it moves.
+        tbLA.Value = g_LAPos(SelectedLA()) - 90
         tbLA.Visible = True
         ' The cursor is centred in the x range that was just set.
         curLA.XPosition = (XLA.Range.Minimum + XLA.Range.Maximum) / 2
@@ -525,7 +638,7 @@ Partial Public Class frmGDS
             PlotOneLA(i, iPos, trace)
         Next
         DrawLAMenuItems()
-        tbLA.Value = g_LAPos(0) - 90
+        tbLA.Value = g_LAPos(iLA) - 90
         tbLA.Visible = True
         curLA.XPosition = (XLA.Range.Minimum + XLA.Range.Maximum) / 2
         curLA.Visible = True

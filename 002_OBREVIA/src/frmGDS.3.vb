@@ -2393,8 +2393,8 @@ Partial Public Class frmGDS
         Me.pageLA.Controls.Add(Me.pbLAImport)
         Me.pageLA.Controls.Add(Me.lblProcess)
         Me.pageLA.Controls.Add(Me.cbLongMem)
-        Me.pageLA.Controls.Add(Me.waveLA)
         Me.pageLA.Controls.Add(Me.tbLA)
+        Me.pageLA.Controls.Add(Me.waveLA)
         Me.pageLA.Controls.Add(Me.lblLA)
         Me.pageLA.ImageIndex = 6
         Me.pageLA.Location = New System.Drawing.Point(4, 54)
@@ -2671,7 +2671,7 @@ Partial Public Class frmGDS
         '
         'cmLA
         '
-        Me.cmLA.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.miLA0, Me.miLA1, Me.miLA2, Me.miLA3, Me.miLA4, Me.miLA5, Me.miLA6, Me.miLA7, Me.miLA8, Me.miLA9, Me.miLA10, Me.miLA11, Me.miLA13, Me.miLA12, Me.miLA14, Me.miLA15, Me.ToolStripMenuItem1, Me.CH1, Me.CH2ToolStripMenuItem, Me.CH3ToolStripMenuItem, Me.CH4ToolStripMenuItem})
+        Me.cmLA.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.miLA0, Me.miLA1, Me.miLA2, Me.miLA3, Me.miLA4, Me.miLA5, Me.miLA6, Me.miLA7, Me.miLA8, Me.miLA9, Me.miLA10, Me.miLA11, Me.miLA12, Me.miLA13, Me.miLA14, Me.miLA15, Me.ToolStripMenuItem1, Me.CH1, Me.CH2ToolStripMenuItem, Me.CH3ToolStripMenuItem, Me.CH4ToolStripMenuItem})
         Me.cmLA.Name = "cmLA"
         Me.cmLA.Size = New System.Drawing.Size(108, 446)
         '
