@@ -347,6 +347,149 @@ Partial Public Class frmGDS
         End Try
 
     End Sub
+
+    ''' <summary>
+    ''' Raised on SaveThread or LoadThread: pBarLoadLA and lblProcess show the progress and the
+    ''' rows so far, set on the UI thread without waiting for it.
+    ''' </summary>
+    Private Sub frmGDS_LoadLAEvent(ByVal progress As Double, ByVal rows As Integer) Handles Me.LoadLAEvent
+        Me.BeginInvoke(New MethodInvoker(Sub()
+                                             pBarLoadLA.Value = CInt(progress)
+                                             lblProcess.Text = rows.ToString
+                                         End Sub))
+    End Sub
+
+    ''' <summary>
+    ''' Imports a file SaveLA wrote: LoadThread reads it back and the UI thread plots it.
+    ''' </summary>
+    Private Sub pbLAImport_Click(ByVal sender As Object, ByVal e As EventArgs) Handles pbLAImport.Click
+        Try
+            dlgOpen.FileName = ""
+            dlgOpen.Filter = "CSV (*.csv)|*.csv"
+            If dlgOpen.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                DeleteLA()
+                g_LAFile = dlgOpen.FileName
+                lblProcess.Visible = True
+                pBarLoadLA.Visible = True
+                Me.Enabled = False
+                LoadThread = New System.Threading.Thread(AddressOf LoadLACSVFile)
+                LoadThread.Start()
+            End If
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' LoadThread's start: reads g_LAFile, as SaveLACSVFile writes it, into g_LATrace (status with
+    ''' the Display flags rebuilt from the Source row) and its analog traces into g_TraceCollection.
+    ''' </summary>
+    Private Sub LoadLACSVFile()
+        Dim sThresholdName() As String = {"Threshold0_3", "Threshold4_7", "Threshold8_11", "Threshold12_15"}
+        Dim sLines(), sFields(), sName As String
+        Dim sSource() As String = {}
+        Dim sThreshold() As String = {}
+        Dim sLAStatus As String = "Format,2.0A" & vbLf
+        Dim i, j, iCH, iNum, iRow As Integer
+        Dim dPeriod, dTime As Double
+        Dim sDisplay As Char() = New String("0"c, 16).ToCharArray()
+        Try
+            sLines = File.ReadAllLines(g_LAFile)
+            ' The Memory Length row holds a pair per analog trace, the LA pair and a last comma.
+            iCH = (Split(sLines(1), ",").Length - 3) / 2
+            Dim sCHStatus(iCH) As String
+            Dim iCHLen(iCH), iCHPos(iCH) As Integer
+            Dim dScale(iCH), dVPos(iCH) As Double
+            iRow = 1
+            Do Until sLines(iRow).StartsWith("Mode,")
+                sFields = Split(sLines(iRow), ",")
+                For i = 0 To iCH - 1
+                    sCHStatus(i) = sCHStatus(i) & sFields(2 * i) & "," & sFields(2 * i + 1) & vbCrLf
+                    Select Case sFields(2 * i)
+                        Case "Memory Length" : iCHLen(i) = CInt(sFields(2 * i + 1))
+                        Case "Vertical Scale" : dScale(i) = CDbl(sFields(2 * i + 1))
+                        Case "Vertical Position" : dVPos(i) = CDbl(sFields(2 * i + 1))
+                    End Select
+                Next
+                ' The LA part, where the row has one: its name and values up to the last comma.
+                sName = sFields(2 * iCH)
+                If sName <> "" Then
+                    Dim sVals(sFields.Length - 2 * iCH - 3) As String
+                    Array.Copy(sFields, 2 * iCH + 1, sVals, 0, sVals.Length)
+                    Select Case sName
+                        Case "Source"
+                            sSource = sVals
+                        Case "Threshold Used"
+                            sThreshold = sVals
+                        Case Else
+                            sLAStatus = sLAStatus & sName & "," & sVals(0) & vbLf
+                            If sName = "Memory Length" Then iNum = CInt(sVals(0))
+                            If sName = "Sampling Period" Then dPeriod = CDbl(sVals(0))
+                    End Select
+                End If
+                iRow = iRow + 1
+            Loop
+            ' The Mode and Waveform Data rows come before the samples.
+            iRow = iRow + 2
+            ' Source lists the displayed channels highest first, with their thresholds beside.
+            For i = 0 To sSource.Length - 1
+                j = CInt(sSource(i).Substring(1))
+                sDisplay(15 - j) = "1"c
+                If Not sLAStatus.Contains(sThresholdName(j \ 4)) Then
+                    sLAStatus = sLAStatus & sThresholdName(j \ 4) & "," & sThreshold(i) & vbLf
+                End If
+            Next
+            sLAStatus = sLAStatus & "Display," & New String(sDisplay) & vbLf
+            Dim dLA(iNum) As Double
+            Dim dCH(iCH, iNum) As Double
+            For i = 0 To iNum - 1
+                sFields = Split(sLines(iRow + i), ",")
+                For j = 0 To iCH - 1
+                    ' Back from volts to 25 units a division.
+                    dCH(j, i) = 25 * CDbl(sFields(2 * j + 1)) / dScale(j)
+                Next
+                For j = 0 To sSource.Length - 1
+                    If sFields(2 * iCH + 1 + j) = "1" Then dLA(i) = dLA(i) + 2 ^ CInt(sSource(j).Substring(1))
+                Next
+                ' The first row's time gives back the horizontal position the writer centred on.
+                If i = 0 Then dTime = CDbl(sFields(2 * iCH)) - (-1 * iNum / 2 - 1) * dPeriod
+                If (i + 1) Mod 1000 = 0 Then RaiseEvent LoadLAEvent(100 * i / iNum, i + 1)
+            Next
+            dLA(iNum) = dLA(iNum - 1)
+            sLAStatus = sLAStatus & "Horizontal Position," & dTime.ToString & vbLf
+            For j = 0 To iCH - 1
+                Dim dData(iNum) As Double
+                iCHLen(j) = Math.Min(iCHLen(j), iNum)
+                For i = 0 To iCHLen(j) - 1
+                    dData(i) = dCH(j, i)
+                Next
+                iCHPos(j) = CInt((4 + dVPos(j) / dScale(j)) * 25) - 100
+                g_TraceCollection.Add(New CTrace(iCHLen(j), iCHLen(j), 0, iCHPos(j), sCHStatus(j), dData))
+            Next
+            g_NumOfLA = sDisplay.Length
+            g_LATrace = New CTrace(iNum + 1, 0, 0, 0, sLAStatus, dLA)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+        Finally
+            Me.BeginInvoke(New MethodInvoker(AddressOf PlotLAImport))
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' On the UI thread once LoadThread ends: the imported channels are plotted as after a read.
+    ''' </summary>
+    Private Sub PlotLAImport()
+        If Not g_LATrace Is Nothing Then
+            PlotLACH()
+            For Each trace As CTrace In g_TraceCollection
+                PlotLAAnalog(trace)
+            Next
+            pbSave.Enabled = True
+        End If
+        lblProcess.Visible = False
+        pBarLoadLA.Visible = False
+        Me.Enabled = True
+    End Sub
 #End Region
 
 #Region "Save Waveform and la info"
