@@ -73,6 +73,27 @@ Public NotInheritable Class FormHost
         Click(Form.pbScan)
     End Sub
 
+    ''' <summary>Waits for the open or save file dialog, types path as its file name and accepts it.</summary>
+    Public Sub AcceptFileDialog(ByVal path As String)
+        Dim dlg As Form = Nothing
+        WaitFor(Function()
+                    dlg = Ui(Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogForm" AndAlso f.Visible))
+                    Return dlg IsNot Nothing
+                End Function)
+        Ui(Sub()
+               Dim box As ComboBox = Nothing
+               Dim find As Action(Of Control) = Sub(c)
+                                                    For Each k As Control In c.Controls
+                                                        If TypeOf k Is ComboBox AndAlso CType(k, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then box = CType(k, ComboBox)
+                                                        find(k)
+                                                    Next
+                                                End Sub
+               find(dlg)
+               box.Text = path
+               CType(dlg.AcceptButton, Button).PerformClick()
+           End Sub)
+    End Sub
+
     Public Sub SelectTab(ByVal index As Integer)
         Ui(Sub() Form.tabDSO.SelectedIndex = index)
     End Sub
