@@ -79,21 +79,23 @@ Public NotInheritable Class FormHost
     ''' any program used, and if that is gone its accept button shows a message box instead.
     ''' </summary>
     Public Sub AcceptFileDialog(ByVal path As String)
-        WaitFor(Function() Ui(Function()
-                                  Dim dlg As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogForm" AndAlso f.Visible)
-                                  If dlg Is Nothing Then Return False
-                                  Dim box As ComboBox = Nothing
-                                  Dim find As Action(Of Control) = Sub(c)
-                                                                       For Each k As Control In c.Controls
-                                                                           If TypeOf k Is ComboBox AndAlso CType(k, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then box = CType(k, ComboBox)
-                                                                           find(k)
-                                                                       Next
-                                                                   End Sub
-                                  find(dlg)
-                                  box.Text = path
-                                  CType(dlg.AcceptButton, Button).PerformClick()
-                                  Return True
-                              End Function))
+        Dim dlg As Form = Nothing
+        WaitFor(Function()
+                    dlg = Ui(Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogForm" AndAlso f.Visible))
+                    Return dlg IsNot Nothing
+                End Function)
+        Ui(Sub()
+               Dim box As ComboBox = Nothing
+               Dim find As Action(Of Control) = Sub(c)
+                                                    For Each k As Control In c.Controls
+                                                        If TypeOf k Is ComboBox AndAlso CType(k, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then box = CType(k, ComboBox)
+                                                        find(k)
+                                                    Next
+                                                End Sub
+               find(dlg)
+               box.Text = path
+               CType(dlg.AcceptButton, Button).PerformClick()
+           End Sub)
     End Sub
 
     Public Sub SelectTab(ByVal index As Integer)
