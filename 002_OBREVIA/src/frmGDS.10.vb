@@ -940,7 +940,7 @@ Partial Public Class frmGDS
             End Select
             l = sIn.LastIndexOf("E")
             m = sIn.Length
-            num = sIn.Substring(0, l - 1)
+            num = sIn.Substring(0, l)
             i = sIn.Substring(l + 1)
 
 

@@ -56,7 +56,8 @@ Partial Public Class frmGDS
 
     Private Sub AddMsg(ByVal index As Integer)
         Dim s As String
-
+        s = g_strMsg(index)
+        listMsg.Items.Add(s)
     End Sub
 
     Private Sub InitialFVC()

@@ -204,6 +204,18 @@ Partial Public Class frmGDS
         g_DSO.InkSave = True
     End Sub
 #End Region
+
+#Region "Rotation"
+    ''' <summary>
+    ''' Sets the DSO200's screen rotation; Read200Img picks its image header by the rotation it reads.
+    ''' </summary>
+    Private Sub rbLandscape_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbLandscape.CheckedChanged
+        If rbLandscape.Checked Then g_DSO.set200Rotation("Landscape")
+    End Sub
+    Private Sub rbPortrait_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbPortrait.CheckedChanged
+        If rbPortrait.Checked Then g_DSO.set200Rotation("Portrait")
+    End Sub
+#End Region
 #Region "Read Data"
     Private Sub StopReadData()
         Try
