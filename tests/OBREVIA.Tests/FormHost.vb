@@ -83,19 +83,6 @@ Public NotInheritable Class FormHost
         Return found
     End Function
 
-    ''' <summary>Waits for the program's file dialog, types path as the file name and accepts it.</summary>
-    Public Sub AcceptFileDialog(ByVal path As String)
-        Dim d As Form = Nothing
-        WaitFor(Function()
-                    d = Ui(Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Name = "DialogForm"))
-                    Return d IsNot Nothing
-                End Function)
-        Ui(Sub()
-               d.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
-               CType(d.AcceptButton, Button).PerformClick()
-           End Sub)
-    End Sub
-
     ''' <summary>Scans for scopes as a user does, and waits for the list to fill.</summary>
     Public Sub Scan()
         Click(Form.pbScan)
