@@ -358,8 +358,11 @@ Namespace ScopeSim
                 End Select
             End If
             If Regex.IsMatch(h, "^:ACQ[1-4]?:STAT$") OrElse h = ":TRIG:STAT" Then Return If(Armed(), "0", "1")
-            m = Regex.Match(h, "^:MEAS:(FREQ|PER|RIS|FALL|VMAX|VMIN|VAV|VRMS|PWID|NWID|VPP)$")
+            m = Regex.Match(h, "^:MEAS:(FREQ|PER|RIS|FALL|VMAX|VMIN|VAV|VRMS|PWID|NWID|VPP|PDUT|VAMP|VHI|VLO)$")
             If m.Success Then Return E(Measure(m.Groups(1).Value, MeasureSource()))
+            m = Regex.Match(h, "^:MEAS:([FL][RF][RF])D$")
+            If m.Success Then Return E(DelayMeasure(m.Groups(1).Value, ChannelOf(QueryText(":MEAS:SOUR1")), ChannelOf(QueryText(":MEAS:SOUR2"))))
+            If h = ":TRIG:FREQ" Then Return E(Measure("FREQ", TriggerSource()))
             Select Case h
                 Case "*IDN" : Return Idn
                 Case ":TIM:SCAL" : Return E(TimeScale())
@@ -372,8 +375,14 @@ Namespace ScopeSim
                     Dim c As String = Stored(h, "")
                     Return If(Regex.IsMatch(c, "^[0-9A-Fa-f]{6}$"), c.ToUpperInvariant(), "FFFFFF")
             End Select
-            Return Stored(h, "0")
+            Dim def As String = Nothing
+            Return Stored(h, If(PowerOn.TryGetValue(h, def), def, "0"))
         End Function
+
+        ' Power-on values of the command files' settings whose range starts above 0.
+        Private Shared ReadOnly PowerOn As New Dictionary(Of String, String) From {
+            {":ACQ:AVER", "2"}, {":TIM:WIND:SCAL", "5.000E-04"}, {":TRIG:HOLD", "1.000E-08"}, {":TRIG:DEL:TIM", "1.000E-07"},
+            {":TRIG:DEL:EVEN", "2"}, {":TRIG:VID:LIN", "1"}, {":TRIG:PULS:TIM", "2.000E-08"}, {":MEAS:SOUR1", "1"}, {":MEAS:SOUR2", "2"}}
 
         Private Sub Apply(h As String, value As String)
             Dim m As Match = Regex.Match(h, "^:KEY:(.+):PRES$")

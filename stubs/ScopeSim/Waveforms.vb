@@ -254,7 +254,7 @@ Namespace ScopeSim
 
 #Region "Measurements"
         ''' <summary>
-        ''' A measurement (FREQ PER RIS FALL VMAX VMIN VAV VRMS PWID NWID VPP) of channel ch's
+        ''' A measurement (FREQ PER RIS FALL VMAX VMIN VAV VRMS PWID NWID VPP PDUT VAMP VHI VLO) of channel ch's
         ''' signal, in volts or seconds, taken over a finely sampled period.
         ''' </summary>
         Public Shared Function Measure(item As String, ch As Integer) As Double
@@ -294,8 +294,30 @@ Namespace ScopeSim
                 Case "NWID"
                     Dim t1 As Double = Crossing(v, mid, False, 0)
                     Return (Crossing(v, mid, True, CInt(Math.Floor(t1))) - t1) * dt
+                Case "PDUT" : Return Measure("PWID", ch) / period * 100
+                Case "VAMP" : Return vpp
+                Case "VHI" : Return vmax
+                Case "VLO" : Return vmin
             End Select
             Return 0
+        End Function
+
+        ''' <summary>
+        ''' A delay measurement on the screen (kind FRR ... LFF: the First or Last edge of ch2, and
+        ''' the Rising or Falling edge of ch1 and of ch2, at the signals' mid level 0 V): from the
+        ''' first such edge of ch1 to the first or last such edge of ch2.
+        ''' </summary>
+        Public Function DelayMeasure(kind As String, ch1 As Integer, ch2 As Integer) As Double
+            Const N As Integer = 20000
+            Dim t0 As Double = TriggerTime() + Delay() - 5 * TimeScale(), dt As Double = 10 * TimeScale() / N
+            Dim e1 As Double = -1, e2 As Double = -1
+            For i As Integer = 0 To N - 1
+                Dim a1 As Double = Signal(ch1, t0 + i * dt), b1 As Double = Signal(ch1, t0 + (i + 1) * dt)
+                Dim a2 As Double = Signal(ch2, t0 + i * dt), b2 As Double = Signal(ch2, t0 + (i + 1) * dt)
+                If e1 < 0 AndAlso If(kind(1) = "R"c, a1 < 0 AndAlso b1 >= 0, a1 > 0 AndAlso b1 <= 0) Then e1 = i + a1 / (a1 - b1)
+                If (e2 < 0 OrElse kind(0) = "L"c) AndAlso If(kind(2) = "R"c, a2 < 0 AndAlso b2 >= 0, a2 > 0 AndAlso b2 <= 0) Then e2 = i + a2 / (a2 - b2)
+            Next
+            Return If(e1 < 0 OrElse e2 < 0, 0, (e2 - e1) * dt)
         End Function
 
         ' Fractional index of the first crossing of level (rising or falling) at or after start.
