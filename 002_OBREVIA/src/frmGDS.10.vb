@@ -205,7 +205,7 @@ Partial Public Class frmGDS
 
     Private Sub lsvCmd_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lsvCmd.SelectedIndexChanged
         Try
-            If lsvCmd.FocusedItem.Index > 0 Then g_iSelectItem = lsvCmd.FocusedItem.Index
+            If lsvCmd.FocusedItem.Index >= 0 Then g_iSelectItem = lsvCmd.FocusedItem.Index
 
 
         Catch Exp As Exception
@@ -270,14 +270,18 @@ Partial Public Class frmGDS
     End Sub
 
     ''' <summary>
-    ''' A row is moved by cloning it, removing the original and inserting the clone one place up.
-    ''' g_iSelectItem then follows the moved row. Row 0 never moves up.
+    ''' A row is moved by removing it and inserting it again one place up (under Mono a clone's cells
+    ''' stay tied to the removed row and no longer show). g_iSelectItem then follows the moved row.
+    ''' Row 0 never moves up.
     ''' </summary>
     Private Sub pbUp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbUp.Click
         Dim ItemUp As New ListViewItem
 
         If g_iSelectItem > 0 Then
-            ItemUp = lsvCmd.Items(g_iSelectItem).Clone
+            ItemUp = lsvCmd.Items(g_iSelectItem)
+            ' Unselected first: removing a selected row raises SelectedIndexChanged, which would
+            ' set g_iSelectItem to the row taking its place.
+            lsvCmd.SelectedItems.Clear()
             lsvCmd.Items.RemoveAt(g_iSelectItem)
             lsvCmd.Items.Insert(g_iSelectItem - 1, ItemUp)
             g_iSelectItem = g_iSelectItem - 1
@@ -291,7 +295,10 @@ Partial Public Class frmGDS
 
         ' The last row never moves down.
         If g_iSelectItem < g_iCmdCnt - 1 Then
-            ItemDu = lsvCmd.Items(g_iSelectItem).Clone
+            ItemDu = lsvCmd.Items(g_iSelectItem)
+            ' Unselected first: removing a selected row raises SelectedIndexChanged, which would
+            ' set g_iSelectItem to the row taking its place.
+            lsvCmd.SelectedItems.Clear()
             lsvCmd.Items.RemoveAt(g_iSelectItem)
             lsvCmd.Items.Insert(g_iSelectItem + 1, ItemDu)
             g_iSelectItem = g_iSelectItem + 1
@@ -301,6 +308,9 @@ Partial Public Class frmGDS
     End Sub
 
     Private Sub lsvCmd_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles lsvCmd.LostFocus
+        ' A click on Remove, Up or Down first takes the focus to that button, which must stay
+        ' enabled for the click.
+        If pbRemove.ContainsFocus Or pbUp.ContainsFocus Or pbDown.ContainsFocus Then Exit Sub
         pbRemove.Enabled = False
         pbUp.Enabled = False
         pbDown.Enabled = False
