@@ -15,6 +15,7 @@ Public NotInheritable Class FormHost
     Private m_thread As Thread
 
     Public Sub New(Optional ByVal personality As String = Nothing)
+        RunFromProgramFolder()
         If personality IsNot Nothing Then
             Scope = New ScopeSim.Scope(personality, "COM3", Environment.CurrentDirectory)
             Scope.Verbose = False
@@ -31,6 +32,21 @@ Public NotInheritable Class FormHost
         m_thread.Start()
         If Not shown.Wait(60000) Then Throw New TimeoutException("frmGDS was not shown")
     End Sub
+
+    ''' <summary>
+    ''' The test host was started as the SDK's testhost, so Application.StartupPath (the folder of
+    ''' the first command-line argument), where the program and the driver look for their data
+    ''' files (FWCMD-*.xml, ...), is not the program's folder. This makes it the tests' output
+    ''' folder, which holds the program and its files (under Mono, which these tests run on).
+    ''' </summary>
+    Public Shared Sub RunFromProgramFolder()
+        If Application.StartupPath = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c) Then Return
+        mono_runtime_set_main_args(1, {IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "OBREVIA.exe")})
+    End Sub
+
+    <Runtime.InteropServices.DllImport("__Internal")>
+    Private Shared Function mono_runtime_set_main_args(ByVal argc As Integer, ByVal argv As String()) As Integer
+    End Function
 
     Public Function Ui(Of T)(ByVal f As Func(Of T)) As T
         Return CType(Form.Invoke(f), T)
@@ -67,6 +83,19 @@ Public NotInheritable Class FormHost
                 End Function, seconds)
         Return found
     End Function
+
+    ''' <summary>Waits for the program's file dialog, types path as the file name and accepts it.</summary>
+    Public Sub AcceptFileDialog(ByVal path As String)
+        Dim d As Form = Nothing
+        WaitFor(Function()
+                    d = Ui(Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Name = "DialogForm"))
+                    Return d IsNot Nothing
+                End Function)
+        Ui(Sub()
+               d.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+               CType(d.AcceptButton, Button).PerformClick()
+           End Sub)
+    End Sub
 
     ''' <summary>Scans for scopes as a user does, and waits for the list to fill.</summary>
     Public Sub Scan()
