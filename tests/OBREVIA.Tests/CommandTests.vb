@@ -191,6 +191,30 @@ Public Class CommandTests
         Assert.Equal("1", dso.ParseCmdStatus(":TIM:SCAL", "1"))
     End Sub
 
+    ''' <summary>
+    ''' The library's example program against the stand-in: identifies the scope, sets the time
+    ''' base, reads a measurement, and saves channel 1's trace and the screen.
+    ''' </summary>
+    <Fact>
+    Public Sub TheExampleProgramUsesTheLibraryAgainstTheScope()
+        FormHost.RunFromProgramFolder()
+        Using sim As New ScopeSim.Scope("1k", "COM3", Environment.CurrentDirectory)
+            sim.Verbose = False
+            sim.Start()
+            Assert.Equal(0, DSODriverExample.Program.Main({"3"}))
+            Assert.Equal("1.000E-03", sim.GetState(":TIM:SCAL"))
+        End Using
+        Dim csv As String() = File.ReadAllLines("ch1.csv")
+        Assert.Equal({"Memory Length,4000", "Trigger Level,0.000E+00", "Source,CH1"}, csv.Take(3).ToArray())
+        Assert.Contains("Horizontal Mode,Main", csv)
+        Assert.Equal(14 + 4000, csv.Length)
+        Using bmp As New Bitmap("screen.bmp")
+            Assert.Equal(New Size(320, 240), bmp.Size)
+        End Using
+        File.Delete("ch1.csv")
+        File.Delete("screen.bmp")
+    End Sub
+
     Private Shared Function Host(ByVal personality As String) As FormHost
         Dim h As New FormHost(personality)
         h.Scan()
