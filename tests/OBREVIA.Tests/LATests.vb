@@ -85,11 +85,12 @@ Public Class LATests
                 h.Ui(Sub()
                          h.Form.dlgSave.InitialDirectory = Path.GetTempPath()
                          h.Form.dlgOpen.InitialDirectory = Path.GetTempPath()
+                         h.Form.lblProcess.Text = ""
                      End Sub)
                 h.ClickAsync(h.Form.pbSave)
                 h.AcceptFileDialog(file)
-                FormHost.WaitFor(Function() h.Ui(Function() h.Form.Enabled And Not h.Form.pBarLoadLA.Visible))
-                Assert.Equal("10000", h.Ui(Function() h.Form.lblProcess.Text))
+                ' The form is enabled until the dialog's loop ends: wait for the last row count too.
+                FormHost.WaitFor(Function() h.Ui(Function() h.Form.Enabled And Not h.Form.pBarLoadLA.Visible And h.Form.lblProcess.Text = "10000"))
                 Dim lines As String() = IO.File.ReadAllLines(file)
                 Assert.Equal("Format,2.0A", lines(0))
                 Assert.StartsWith("Source,CH1,Source,CH2,Source,CH3,Source,CH4,Source,D15,D14,", lines(3))
@@ -103,10 +104,10 @@ Public Class LATests
                     Next
                 Next
 
+                h.Ui(Sub() h.Form.lblProcess.Text = "")
                 h.ClickAsync(h.Form.pbLAImport)
                 h.AcceptFileDialog(file)
-                FormHost.WaitFor(Function() h.Ui(Function() h.Form.Enabled And h.Form.waveLA.Plots(0).Visible))
-                Assert.Equal("10000", h.Ui(Function() h.Form.lblProcess.Text))
+                FormHost.WaitFor(Function() h.Ui(Function() h.Form.Enabled And h.Form.waveLA.Plots(0).Visible And h.Form.lblProcess.Text = "10000"))
                 AssertChannelsFollowBits(h, words)
                 For p As Integer = 16 To 19
                     Dim y As Double() = PlotData(h, p)
