@@ -22,15 +22,22 @@ Public NotInheritable Class FormHost
             Scope.Start()
         End If
         Dim shown As New ManualResetEventSlim
+        Dim failure As Exception = Nothing
         m_thread = New Thread(Sub()
-                                  Form = New frmGDS
-                                  AddHandler Form.Shown, Sub() shown.Set()
-                                  Application.Run(Form)
+                                  Try
+                                      Form = New frmGDS
+                                      AddHandler Form.Shown, Sub() shown.Set()
+                                      Application.Run(Form)
+                                  Catch ex As Exception
+                                      failure = ex
+                                      shown.Set()
+                                  End Try
                               End Sub)
         m_thread.SetApartmentState(ApartmentState.STA)
         m_thread.IsBackground = True
         m_thread.Start()
         If Not shown.Wait(60000) Then Throw New TimeoutException("frmGDS was not shown")
+        If failure IsNot Nothing Then Throw New InvalidOperationException("frmGDS failed", failure)
     End Sub
 
     ''' <summary>
