@@ -998,49 +998,12 @@ Partial Public Class frmGDS
 
 
     ''' <summary>
-    ''' The DSO200's long memory: CH1 and CH2 (the channels its tab shows) are read as the 2KA reader
-    ''' reads them, the status coming from the header before the data block.
+    ''' The DSO200's long memory: its two channels are read as the 2KA reader reads a two-channel
+    ''' scope, on the port opened for the read and closed after it.
     ''' </summary>
     Private Sub Read200LongData()
-        Dim i As Integer
-        Dim dblSignalData(2000000) As Double
-        Dim item As CheckBox
-        Dim arraynew As ArrayList = New ArrayList
-        arraynew.Add(cbLMCH1)
-        arraynew.Add(cbLMCH2)
-        Dim iDataLen, iPos As Integer
-        Dim strSignalLMInfo, sCH As String
         g_DSO.Open(g_iSelectDSO)
-        For i = 0 To 1
-            item = arraynew.Item(i)
-            If item.Checked Then
-                sCH = (i + 1).ToString
-                g_DSO.SendCmd(":CHAN" & sCH & ":DISP ON", False)
-                If Not g_DSO.CheckLongDataStatus(sCH, 10) Then MessageBox.Show("Raw data is not ready!")
-            End If
-        Next
-        g_DSO.SendCmd(":STOP", False)
-        For i = 0 To 1
-            item = arraynew.Item(i)
-            If item.Checked Then
-                strSignalLMInfo = ""
-                sCH = (i + 1).ToString
-                iDataLen = g_DSO.ReadLongData(sCH, dblSignalData, strSignalLMInfo)
-                strSignalLMInfo = strSignalLMInfo.Replace(";", vbCrLf)
-                iPos = g_DSO.ReadCHPos(sCH)
-                Dim trace As New CTrace(iDataLen, 0, 0, iPos, strSignalLMInfo, dblSignalData)
-                PlotLMCH(trace)
-                g_LMTraceCollection.Add(trace)
-                SetLMProgress(sCH, 100)
-                SelectLM(i + 1)
-            End If
-        Next
-        g_DSO.SendCmd(":RUN", False)
+        Read2KALongData()
         g_DSO.Close()
-        pbRead.Enabled = True
-        pbSave.Enabled = True
-        pbDelete.Enabled = True
-        cbLMCH1.Enabled = True
-        cbLMCH2.Enabled = True
     End Sub
 End Class

@@ -25,8 +25,9 @@ Partial Public Class frmGDS
         Dim strSignalLMInfo, sCH, strCmd As String
         sCH = ""
         bTrackingCursor = False
-        ' DSO types 13 and 15 are handled as two-channel models; every other type as four-channel.
-        If g_DSO.getDSOType = 13 Or g_DSO.getDSOType = 15 Then
+        ' DSO types 13 and 15 and the DSO200 are handled as two-channel models; every other type
+        ' as four-channel.
+        If g_DSO.getDSOType = 13 Or g_DSO.getDSOType = 15 Or g_DSO.getDSOType = DSOType.DSO200 Then
             iLength = 2
         Else
             iLength = 4
