@@ -507,24 +507,17 @@ Namespace NationalInstruments.UI.WindowsForms
         End Sub
 
         Private Sub DrawYStrip(ByVal g As Graphics, ByVal a As YAxis, ByVal area As Rectangle, ByVal stripRight As Integer, ByVal width As Integer, ByVal fontHeight As Integer)
-            Dim md As AxisDivisions = a.MajorDivisions
-            If md.TickVisible Then
-                Using pen As New Pen(LabelColor(md.TickColor))
-                    For Each v As Double In a.DivisionValues(True, area.Height)
-                        Dim y As Single = PixelY(v, a, area)
-                        g.DrawLine(pen, stripRight - md.TickLength, y, stripRight, y)
-                    Next
-                End Using
-            End If
-            Dim mn As AxisDivisions = a.MinorDivisions
-            If mn.TickVisible Then
-                Using pen As New Pen(LabelColor(mn.TickColor))
-                    For Each v As Double In a.DivisionValues(False, area.Height)
-                        Dim y As Single = PixelY(v, a, area)
-                        g.DrawLine(pen, stripRight - mn.TickLength, y, stripRight, y)
-                    Next
-                End Using
-            End If
+            For Each major As Boolean In {True, False}
+                Dim dv As AxisDivisions = If(major, a.MajorDivisions, a.MinorDivisions)
+                If dv.TickVisible Then
+                    Using pen As New Pen(LabelColor(dv.TickColor))
+                        For Each v As Double In a.DivisionValues(major, area.Height)
+                            Dim y As Single = PixelY(v, a, area)
+                            g.DrawLine(pen, stripRight - dv.TickLength, y, stripRight, y)
+                        Next
+                    End Using
+                End If
+            Next
             For Each d As AxisCustomDivision In a.CustomDivisions
                 If d.TickVisible AndAlso InRange(d.Value, a) Then
                     Using pen As New Pen(LabelColor(d.TickColor), Math.Max(1.0F, d.LineWidth))
