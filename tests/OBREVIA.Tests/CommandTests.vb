@@ -133,10 +133,6 @@ Public Class CommandTests
             h.Click(h.Form.pbRead)
             FormHost.WaitFor(Function() h.Ui(Function() h.Form.lsvCmd.Items(2).ForeColor = Color.Blue))
             Dim saved As String() = Rows(h)
-            h.Ui(Sub()
-                     h.Form.dlgSave.InitialDirectory = Path.GetDirectoryName(file)
-                     h.Form.dlgOpen.InitialDirectory = Path.GetDirectoryName(file)
-                 End Sub)
             h.ClickAsync(h.Form.pbSave)
             h.AcceptFileDialog(file)
             Dim text As String = ":TIM:SCAL^5.000E-04^Query^Horizontal scale (s/div)" & vbCrLf & ":TIM:SWE^Main^Query^Horizontal mode" & vbCrLf &

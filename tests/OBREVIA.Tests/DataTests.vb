@@ -66,18 +66,11 @@ Public Class DataTests
              End Sub)
     End Sub
 
-    ''' <summary>
-    ''' An empty folder beside the tests, where the file dialogs open (Mono's dialog otherwise opens
-    ''' in the last folder any program used, which may be gone). It is kept, so it stays valid.
-    ''' </summary>
-    Private Shared Function NewFolder(ByVal h As FormHost) As String
+    ''' <summary>An empty folder beside the tests for the files a test saves.</summary>
+    Private Shared Function NewFolder() As String
         Dim d As String = Path.Combine(Environment.CurrentDirectory, "DataTests")
         If Directory.Exists(d) Then Directory.Delete(d, True)
         Directory.CreateDirectory(d)
-        h.Ui(Sub()
-                 h.Form.dlgSave.InitialDirectory = d
-                 h.Form.dlgOpen.InitialDirectory = d
-             End Sub)
         Return d
     End Function
 
@@ -252,7 +245,7 @@ Public Class DataTests
     <Fact>
     Public Sub SaveWritesFastAndDetailCsvAndTheGraph()
         Using h As FormHost = ReadData("1k", 1, 2)
-            Dim dir As String = NewFolder(h)
+            Dim dir As String = NewFolder()
             ClickWithFile(h, h.Form.pbSave, Path.Combine(dir, "f.csv"))
             ClickWithFile(h, h.Form.pbSave, Path.Combine(dir, "d.csv"), True)
             ClickWithFile(h, h.Form.pbSave, Path.Combine(dir, "g.png"))
@@ -278,7 +271,7 @@ Public Class DataTests
     <Fact>
     Public Sub LoadReadsBackASavedTrace()
         Using h As FormHost = ReadData("1k", 1)
-            Dim dir As String = NewFolder(h)
+            Dim dir As String = NewFolder()
             ClickWithFile(h, h.Form.pbSave, Path.Combine(dir, "w.csv"))
             ClickWithFile(h, h.Form.pbLoadData, Path.Combine(dir, "w1.csv"))
             Assert.Equal(2, h.Ui(Function() h.Form.lsvStatus.Items.Count))

@@ -26,6 +26,10 @@ Public NotInheritable Class FormHost
         m_thread = New Thread(Sub()
                                   Try
                                       Form = New frmGDS
+                                      ' Mono's file dialogs open in the last folder any program used, and if
+                                      ' that is gone their accept button shows a message box instead.
+                                      Form.dlgSave.InitialDirectory = IO.Path.GetTempPath()
+                                      Form.dlgOpen.InitialDirectory = IO.Path.GetTempPath()
                                       AddHandler Form.Shown, Sub() shown.Set()
                                       Application.Run(Form)
                                   Catch ex As Exception
@@ -96,9 +100,7 @@ Public NotInheritable Class FormHost
     End Sub
 
     ''' <summary>
-    ''' Waits for the open or save file dialog, types path as its file name and accepts it. Preset
-    ''' the dialog's InitialDirectory to an existing folder: Mono's dialog opens in the last folder
-    ''' any program used, and if that is gone its accept button shows a message box instead.
+    ''' Waits for the open or save file dialog, types path as its file name and accepts it.
     ''' </summary>
     Public Sub AcceptFileDialog(ByVal path As String)
         Dim dlg As Form = Nothing

@@ -81,12 +81,7 @@ Public Class LATests
                     plots.Add(PlotData(h, p))
                 Next
 
-                ' Mono's file dialog opens in the last folder any program used, which may be gone.
-                h.Ui(Sub()
-                         h.Form.dlgSave.InitialDirectory = Path.GetTempPath()
-                         h.Form.dlgOpen.InitialDirectory = Path.GetTempPath()
-                         h.Form.lblProcess.Text = ""
-                     End Sub)
+                h.Ui(Sub() h.Form.lblProcess.Text = "")
                 h.ClickAsync(h.Form.pbSave)
                 h.AcceptFileDialog(file)
                 ' The form is enabled until the dialog's loop ends: wait for the last row count too.

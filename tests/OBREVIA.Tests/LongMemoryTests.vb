@@ -116,10 +116,6 @@ Public Class LongMemoryTests
         Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "lmtest" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(dir)
         Using h As FormHost = Open("1k", 2)
-            h.Ui(Sub()
-                     h.Form.dlgSave.InitialDirectory = dir
-                     h.Form.dlgOpen.InitialDirectory = dir
-                 End Sub)
             Read(h)
             Dim before As Double() = Plotted(h, 2)
             For Each detail As Boolean In {False, True}
