@@ -510,11 +510,11 @@ Partial Public Class frmGDS
                 ReadDSO()
 
                 ' The UI thread waits here until ReadLA ends, because PlotLACH needs the finished
-                ' data.
+                ' data; a read that brought no capture plots nothing.
                 While (ReadThread.IsAlive)
                     ReadThread.Join()
                 End While
-                PlotLACH()
+                If Not g_LATrace Is Nothing Then PlotLACH()
 
         End Select
 

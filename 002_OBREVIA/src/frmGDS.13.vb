@@ -478,7 +478,7 @@ Partial Public Class frmGDS
         Finally
             g_DSO.Close()
             pbRead.Enabled = True
-            pbSave.Enabled = True
+            pbSave.Enabled = Not g_LATrace Is Nothing
         End Try
     End Sub
 

@@ -2660,10 +2660,10 @@ Partial Public Class frmGDS
         Me.waveLA.ContextMenuStrip = Me.cmLA
         Me.waveLA.Cursors.AddRange(New NationalInstruments.UI.XYCursor() {Me.curLA1, Me.curLA2, Me.curLA})
         Me.waveLA.ImmediateUpdates = True
-        Me.waveLA.Location = New System.Drawing.Point(3, 16)
+        Me.waveLA.Location = New System.Drawing.Point(57, 16)
         Me.waveLA.Name = "waveLA"
         Me.waveLA.Plots.AddRange(New NationalInstruments.UI.WaveformPlot() {Me.WaveformPlot1, Me.WaveformPlot2, Me.WaveformPlot3, Me.WaveformPlot4, Me.WaveformPlot5, Me.WaveformPlot6, Me.WaveformPlot7, Me.WaveformPlot8, Me.WaveformPlot9, Me.WaveformPlot10, Me.WaveformPlot11, Me.WaveformPlot12, Me.WaveformPlot13, Me.WaveformPlot14, Me.WaveformPlot15, Me.WaveformPlot16, Me.plotCH1, Me.plotCH2, Me.plotCH3, Me.plotCH4})
-        Me.waveLA.Size = New System.Drawing.Size(833, 408)
+        Me.waveLA.Size = New System.Drawing.Size(779, 408)
         Me.waveLA.TabIndex = 20
         Me.waveLA.UseColorGenerator = True
         Me.waveLA.XAxes.AddRange(New NationalInstruments.UI.XAxis() {Me.XLA})

@@ -47,7 +47,8 @@ Partial Public Class frmGDS
 				listDSO.SelectedIndex = 0
 			ElseIf iPortCnt = 0 Then
 				' When nothing is found, this message becomes the only list item and has no
-				' matching iDSOPort entry.
+				' matching iDSOPort entry, so the selection guard is closed again.
+				g_iSelectDSO = 0
 				listDSO.Items.Add(g_strMsg(0))
 			End If
 		End Try

@@ -11,6 +11,10 @@ Partial Public Class frmGDS
 #Region "Save waveform data"
 
     Private Sub DisableReadData()
+        ' When zoomed, the zoomed traces are shown again at their full X range, as Reset does.
+        ' The read adds traces, so gbH's menu is built again on the next right-click.
+        If g_bRoom Then pbClear_Click(Nothing, Nothing)
+        cmCH2.MenuItems.Clear()
         trackPlot.Value = 0
         trackPlot.Visible = False
         Dim i As Integer
@@ -18,15 +22,6 @@ Partial Public Class frmGDS
             g_PBCollection(i).Enabled = False
         Next
         pbDelete.Enabled = False
-        ' When zoomed, plot 10 holds the zoom view, so the selected plot is shown again at its
-        ' full X range.
-        If g_bRoom Then
-            waveDSO.Plots(10).Visible = False
-            waveDSO.Plots(g_iSelectPlot).Visible = True
-            lblLeft.Text = "0"
-            lblRight.Text = CStr(waveDSO.Plots(g_iSelectPlot).XAxis.Range.Maximum)
-            g_bRoom = False
-        End If
     End Sub
 
     Private Sub EnableReadData()
@@ -484,8 +479,8 @@ Partial Public Class frmGDS
             For Each trace As CTrace In g_TraceCollection
                 PlotLAAnalog(trace)
             Next
-            pbSave.Enabled = True
         End If
+        pbSave.Enabled = Not g_LATrace Is Nothing
         lblProcess.Visible = False
         pBarLoadLA.Visible = False
         Me.Enabled = True

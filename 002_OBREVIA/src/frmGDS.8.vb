@@ -30,6 +30,7 @@ Partial Public Class frmGDS
 
                 TrcTemp = New CTrace(strFileName, Me, 0)
                 g_TraceCollection.Add(TrcTemp)
+                cmCH2.MenuItems.Clear()
 
                 ' The new trace becomes the selected plot. Plot indexes are 0-based, while
                 ' Collection items are 1-based, hence the + 1 on every lookup.
@@ -103,6 +104,7 @@ Partial Public Class frmGDS
                         End If
                         g_TraceCollection.Item(iIndex).Left = g_dXPlotPos
                         g_TraceCollection.Item(iIndex).Right = g_dXPlotPos + g_dPlotLen
+                        UpdateTimeBase(iIndex - 1, iDataLen)
                     End If
                 Next
             Else
@@ -407,6 +409,7 @@ Partial Public Class frmGDS
         SelectedPlot = waveDSO.Plots(g_iSelectPlot).LineColor  'Keep the color of the plot user wants to delete
 
         g_TraceCollection.Remove(g_iSelectPlot + 1)
+        cmCH2.MenuItems.Clear()
 
         li = lsvStatus.Items.Item(g_iSelectPlot)   'Find the item in the listview user wants to delete
         lsvStatus.Items.Remove(li) 'Remove the item

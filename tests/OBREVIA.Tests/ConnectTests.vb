@@ -13,6 +13,13 @@ Public Class ConnectTests
             Assert.Equal("Serial No. : " & h.Scope.Serial, h.Ui(Function() h.Form.lblSerial.Text))
             Assert.Equal(DSODriver.CDSO.DSOType.DSO2KA4H, h.Form.g_DSO.getDSOType())
             Assert.Equal(3, h.Form.g_iSelectDSO)
+
+            ' With the scope gone, a scan lists the message only, and clicking it changes nothing.
+            h.Scope.Stop()
+            h.Scan()
+            Assert.Equal(0, h.Form.g_iSelectDSO)
+            h.Ui(Sub() h.Form.listDSO.SelectedIndex = 0)
+            Assert.Equal("Serial No. : " & h.Scope.Serial, h.Ui(Function() h.Form.lblSerial.Text))
         End Using
     End Sub
 

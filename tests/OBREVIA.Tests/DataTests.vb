@@ -222,6 +222,16 @@ Public Class DataTests
             Assert.Equal({4000.0, 4000.0}, {XMax(h, 0), XMax(h, 1)})
             Assert.Equal({"0", "4000"}, h.Ui(Function() {h.Form.lblLeft.Text, h.Form.lblRight.Text}))
             Assert.Equal(Shown(s2), Plot(h, 1, 4000))
+            Assert.Equal({"800uS", "800uS"}, {Row(h, 0)(2), Row(h, 1)(2)})
+
+            ' A read while zoomed shows both traces whole again and empties the menu, which no
+            ' longer matches the traces; a zoom then acts on the new selected trace.
+            h.Click(h.Form.pbRoomIn)
+            h.Click(h.Form.pbRead)
+            Assert.Equal({4000.0, 4000.0}, {XMax(h, 0), XMax(h, 1)})
+            Assert.Equal(0, h.Ui(Function() h.Form.cmCH2.MenuItems.Count))
+            h.Click(h.Form.pbRoomIn)
+            Assert.Equal({4000.0, 2500.0}, {XMax(h, 2), XMax(h, 3)})
         End Using
     End Sub
 
@@ -229,8 +239,10 @@ Public Class DataTests
     <Fact>
     Public Sub DeleteRemovesTheSelectedTrace()
         Using h As FormHost = ReadData("1k", 1, 2)
+            RightClickChoose(h, h.Form.gbH, h.Form.cmCH2, 0)
             h.Click(h.Form.pbCH1)
             h.Click(h.Form.pbDelete)
+            Assert.Equal(0, h.Ui(Function() h.Form.cmCH2.MenuItems.Count))
             Assert.Equal(1, h.Ui(Function() h.Form.lsvStatus.Items.Count))
             Assert.Equal("CH2", Row(h, 0)(0))
             Assert.Equal(Shown(h.Scope.Samples(2)), Plot(h, 0, 4000))

@@ -4,7 +4,7 @@ Imports System.Runtime.Serialization.Formatters.Binary
 ''' <summary>The LA tab (2KA with the LA option): read, save and import, move a channel, the toolbar.</summary>
 Public Class LATests
 
-    Private Shared ReadOnly LADat As String = Path.Combine(Application.StartupPath, "LA.dat")
+    Private Shared ReadOnly LADat As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "LA.dat")
 
     ''' <summary>Scans, opens the LA tab and clicks Read; returns once the channels are plotted.</summary>
     Private Shared Sub Read(ByVal h As FormHost)
@@ -15,6 +15,16 @@ Public Class LATests
             FormHost.WaitFor(Function() h.Ui(Function() h.Form.tabDSO.SelectedIndex = 5 And Application.OpenForms.Count = 1))
         End If
         h.Click(h.Form.pbRead)
+    End Sub
+
+    ''' <summary>Closes the message box of a worker thread, for which the UI thread may be waiting.</summary>
+    Private Shared Sub CloseWorkerMessage()
+        Dim box As Form = Nothing
+        FormHost.WaitFor(Function()
+                             box = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+                             Return box IsNot Nothing
+                         End Function)
+        box.Invoke(New Action(Sub() box.Close()))
     End Sub
 
     Private Shared Function Positions() As String()
@@ -59,12 +69,21 @@ Public Class LATests
             Assert.Equal(100, h.Ui(Function() h.Form.pBarLACH4.Value))
             Assert.False(h.Ui(Function() h.Form.pbLA.Visible Or h.Form.pbLACH1.Visible))
             Assert.True(h.Ui(Function() h.Form.tbLA.Visible And h.Form.curLA.Visible))
+            ' The trackbar leaves the axis strip with the channels' label marks in sight.
+            Assert.False(h.Ui(Function() h.Form.tbLA.Bounds.IntersectsWith(h.Form.waveLA.Bounds)))
 
             ' Long memory reads :DIG:LMEM?, and a second read in the same run works.
             h.Ui(Sub() h.Form.cbLongMem.Checked = True)
             h.Click(h.Form.pbRead)
             Assert.Contains(":DIG:LMEM?", h.Scope.Received)
             AssertChannelsFollowBits(h, h.Scope.LAWords(True))
+
+            ' A read with no scope answering brings no capture: its message, no plot and no Save.
+            h.Scope.Stop()
+            h.ClickAsync(h.Form.pbRead)
+            CloseWorkerMessage()
+            FormHost.WaitFor(Function() h.Ui(Function() h.Form.pbRead.Enabled))
+            Assert.False(h.Ui(Function() h.Form.pbSave.Enabled Or h.Form.waveLA.Plots(0).Visible))
         End Using
     End Sub
 
@@ -113,6 +132,14 @@ Public Class LATests
                 Next
                 Assert.Equal(x.Minimum, h.Ui(Function() h.Form.XLA.Range.Minimum), 12)
                 Assert.Equal(x.Maximum, h.Ui(Function() h.Form.XLA.Range.Maximum), 12)
+
+                ' A CSV that is no LA file brings no capture: its message, and Save stays off.
+                IO.File.WriteAllText(file, "Format,1.0B" & vbLf)
+                h.ClickAsync(h.Form.pbLAImport)
+                h.AcceptFileDialog(file)
+                CloseWorkerMessage()
+                FormHost.WaitFor(Function() h.Ui(Function() h.Form.Enabled))
+                Assert.False(h.Ui(Function() h.Form.pbSave.Enabled))
             End Using
         Finally
             IO.File.Delete(file)
