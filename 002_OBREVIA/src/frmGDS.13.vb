@@ -732,20 +732,9 @@ Partial Public Class frmGDS
     End Sub
 
     ' The channel buttons beside the progress bars (coloured by PlotLMCH) select their channel.
-    Private Sub pbLMCH1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles pbLMCH1.Click
-        SelectLM(1)
-    End Sub
-
-    Private Sub pbLMCH2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles pbLMCH2.Click
-        SelectLM(2)
-    End Sub
-
-    Private Sub pbLMCH3_Click(ByVal sender As Object, ByVal e As EventArgs) Handles pbLMCH3.Click
-        SelectLM(3)
-    End Sub
-
-    Private Sub pbLMCH4_Click(ByVal sender As Object, ByVal e As EventArgs) Handles pbLMCH4.Click
-        SelectLM(4)
+    Private Sub pbLMCH_Click(ByVal sender As Object, ByVal e As EventArgs) Handles pbLMCH1.Click, pbLMCH2.Click, pbLMCH3.Click, pbLMCH4.Click
+        Dim pbLMCH() As Button = {pbLMCH1, pbLMCH2, pbLMCH3, pbLMCH4}
+        SelectLM(Array.IndexOf(pbLMCH, sender) + 1)
     End Sub
 #End Region
 
