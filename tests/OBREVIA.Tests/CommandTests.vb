@@ -158,9 +158,7 @@ Public Class CommandTests
     <Fact>
     Public Sub NamedPropertySetAndGetReachTheScope()
         FormHost.RunFromProgramFolder()
-        Using sim As New ScopeSim.Scope("1k", "COM3", Environment.CurrentDirectory)
-            sim.Verbose = False
-            sim.Start()
+        Using sim As ScopeSim.Scope = FormHost.StartScope("1k")
             Dim dso As New DSODriver.CDSO
             dso.Port = 3
             dso.timebase.scale = "2.000E-03"
@@ -194,9 +192,7 @@ Public Class CommandTests
     <Fact>
     Public Sub TheExampleProgramUsesTheLibraryAgainstTheScope()
         FormHost.RunFromProgramFolder()
-        Using sim As New ScopeSim.Scope("1k", "COM3", Environment.CurrentDirectory)
-            sim.Verbose = False
-            sim.Start()
+        Using sim As ScopeSim.Scope = FormHost.StartScope("1k")
             Assert.Equal(0, DSODriverExample.Program.Main({"3"}))
             Assert.Equal("1.000E-03", sim.GetState(":TIM:SCAL"))
         End Using
@@ -212,10 +208,7 @@ Public Class CommandTests
     End Sub
 
     Private Shared Function Host(ByVal personality As String) As FormHost
-        Dim h As New FormHost(personality)
-        h.Scan()
-        h.SelectTab(3)
-        Return h
+        Return FormHost.OnTab(personality, 3)
     End Function
 
     Private Shared Sub SelectNode(ByVal h As FormHost, ByVal name As String)

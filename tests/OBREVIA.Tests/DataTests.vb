@@ -9,9 +9,7 @@ Public Class DataTests
 
     ''' <summary>Scans, opens the Data tab, ticks the given channels and clicks Read.</summary>
     Private Shared Function ReadData(ByVal personality As String, ByVal ParamArray chs As Integer()) As FormHost
-        Dim h As New FormHost(personality)
-        h.Scan()
-        h.SelectTab(2)
+        Dim h As FormHost = FormHost.OnTab(personality, 2)
         h.Ui(Sub()
                  h.Form.cbCH1.Checked = chs.Contains(1)
                  h.Form.cbCH2.Checked = chs.Contains(2)

@@ -16,11 +16,7 @@ Public NotInheritable Class FormHost
 
     Public Sub New(Optional ByVal personality As String = Nothing)
         RunFromProgramFolder()
-        If personality IsNot Nothing Then
-            Scope = New ScopeSim.Scope(personality, "COM3", Environment.CurrentDirectory)
-            Scope.Verbose = False
-            Scope.Start()
-        End If
+        If personality IsNot Nothing Then Scope = StartScope(personality)
         Dim shown As New ManualResetEventSlim
         Dim failure As Exception = Nothing
         m_thread = New Thread(Sub()
@@ -43,6 +39,22 @@ Public NotInheritable Class FormHost
         If Not shown.Wait(60000) Then Throw New TimeoutException("frmGDS was not shown")
         If failure IsNot Nothing Then Throw New InvalidOperationException("frmGDS failed", failure)
     End Sub
+
+    ''' <summary>Starts the scope stand-in of the given personality on COM3 in the working directory.</summary>
+    Public Shared Function StartScope(ByVal personality As String) As ScopeSim.Scope
+        Dim sim As New ScopeSim.Scope(personality, "COM3", Environment.CurrentDirectory)
+        sim.Verbose = False
+        sim.Start()
+        Return sim
+    End Function
+
+    ''' <summary>Runs frmGDS with the stand-in, scans as a user does and opens the tab at index.</summary>
+    Public Shared Function OnTab(ByVal personality As String, ByVal index As Integer) As FormHost
+        Dim h As New FormHost(personality)
+        h.Scan()
+        h.SelectTab(index)
+        Return h
+    End Function
 
     ''' <summary>
     ''' The test host was started as the SDK's testhost, so Application.StartupPath (the folder of

@@ -8,10 +8,7 @@ Imports System.Reflection
 Public Class ImageTests
 
     Private Shared Function Open(ByVal personality As String) As FormHost
-        Dim h As New FormHost(personality)
-        h.Scan()
-        h.SelectTab(1)
-        Return h
+        Return FormHost.OnTab(personality, 1)
     End Function
 
     Private Shared Function Outputs(ByVal h As FormHost) As Integer

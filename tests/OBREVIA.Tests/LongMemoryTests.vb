@@ -6,9 +6,7 @@ Public Class LongMemoryTests
 
     ' Scans, opens the tab and ticks only the given channels.
     Private Shared Function Open(ByVal personality As String, ParamArray chs As Integer()) As FormHost
-        Dim h As New FormHost(personality)
-        h.Scan()
-        h.SelectTab(4)
+        Dim h As FormHost = FormHost.OnTab(personality, 4)
         h.Ui(Sub()
                  Dim cbs As CheckBox() = {h.Form.cbLMCH1, h.Form.cbLMCH2, h.Form.cbLMCH3, h.Form.cbLMCH4}
                  For i As Integer = 0 To 3
