@@ -50,13 +50,13 @@ Public Class CTrace
         ' returns a fixed 25001-element array.
         If lenData > 25000 Then
             m_iDataLen = 4000
-            ' VB "/" rounds to the nearest integer: 100000 / 4000 = 25, so every 25th sample is
-            ' kept; 30000 / 4000 = 7.5 rounds to 8, giving 3750 kept samples.
             count = m_iSourceDataLen / m_iDataLen
 
+            ' Sample j of the 4000 is source sample j * lenData / 4000, rounded up: every 25th of
+            ' 100000, and of 30000 samples 0, 8, 15, 23, ...
             j = 0
             For i = 0 To m_iSourceDataLen - 1 Step 1
-                If i Mod count = 0 Then
+                If j < m_iDataLen AndAlso CLng(i) * m_iDataLen >= CLng(j) * m_iSourceDataLen Then
                     m_dData(j) = dData(i)
                     j += 1
                 End If
@@ -99,7 +99,9 @@ Public Class CTrace
         ' After the loop i equals the length, so the last sample is repeated one slot past the
         ' end.
         m_dSource(i) = m_dSource(i - 1)
+        m_iDataLen = m_iSourceDataLen
         Array.Copy(m_dSource, m_dData, m_iDataLen)
+        m_iRight = m_iDataLen
     End Sub
 
     Public Sub New(ByVal strFile As String, ByVal parent As Object, Optional ByVal source As Integer = 0)
@@ -209,7 +211,7 @@ Public Class CTrace
 
             j = 0
             For i = 0 To m_iSourceDataLen - 1 Step 1
-                If i Mod count = 0 Then
+                If j < m_iDataLen AndAlso CLng(i) * m_iDataLen >= CLng(j) * m_iSourceDataLen Then
                     m_dData(j) = m_dSource(i)
                     j += 1
                 End If
@@ -234,6 +236,7 @@ Public Class CTrace
         m_iScopeDataLen = ReadStatusInfo("SCOPE DATA LENGTH")
         m_iScopeDataShift = ReadStatusInfo("SCOPE DATA SHIFT")
         m_iDataLen = ReadStatusInfo("RECORD LENGTH")
+        m_iSourceDataLen = m_iDataLen
 
         Dim vPos As Double = ReadStatusInfo("VERTICAL POSITION")
         Dim scale As Double = ReadStatusInfo("VERTICAL SCALE")

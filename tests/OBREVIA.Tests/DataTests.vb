@@ -291,6 +291,26 @@ Public Class DataTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A file with the record-length header (its status, "VALUE," and index,value lines) loads as
+    ''' a trace that saves Detail and Fast with all its samples.
+    ''' </summary>
+    <Fact>
+    Public Sub ARecordLengthFileSavesItsSamples()
+        Using h As FormHost = FormHost.OnTab("1k", 2)
+            Dim dir As String = NewFolder()
+            Dim v As Double() = Enumerable.Range(0, 4000).Select(Function(i) CDbl(i Mod 50)).ToArray()
+            File.WriteAllText(Path.Combine(dir, "r.csv"), String.Join(vbCrLf, {"SCOPE DATA LENGTH,4000", "SCOPE DATA SHIFT,0", "RECORD LENGTH,4000",
+                "VERTICAL SCALE,0.5", "VERTICAL POSITION,0", "Memory Length,4000,", "Source,CH1,", "Vertical Scale,5.000E-01,",
+                "Vertical Position,0.000E+00,", "Horizontal Position,0.000E+00,", "Sampling Period,2E-06,", "VALUE,"}.Concat(v.Select(Function(x, i) i & "," & x))) & vbCrLf)
+            ClickWithFile(h, h.Form.pbLoadData, Path.Combine(dir, "r.csv"))
+            ClickWithFile(h, h.Form.pbSave, Path.Combine(dir, "d.csv"), True)
+            Assert.Equal(4000, File.ReadAllLines(Path.Combine(dir, "d1.csv")).SkipWhile(Function(l) l <> "VALUE,").Count() - 1)
+            ClickWithFile(h, h.Form.pbSave, Path.Combine(dir, "f.csv"))
+            Assert.Equal(v, File.ReadAllLines(Path.Combine(dir, "f1.csv")).SkipWhile(Function(l) l <> "VALUE,").Skip(1).Select(Function(l) CDbl(l.TrimEnd(","c))))
+        End Using
+    End Sub
+
     Private Class DoubleComparer
         Implements IEqualityComparer(Of Double)
         Public Overloads Function Equals(ByVal x As Double, ByVal y As Double) As Boolean Implements IEqualityComparer(Of Double).Equals
