@@ -48,14 +48,15 @@ Partial Public Class frmGDS
             End If
             ' offs is the absolute position, not the step, so each sample gets the full position
             ' added.
-            For i = start To cnt - 1
+            For i = start To start + cnt - 1
                 y_data(i) = y_data(i) + offs
             Next
-            ' Repeats the last sample into slot cnt, so the data must hold at least cnt + 1
-            ' values. A cnt of 0 reads index -1 and ends in the catch.
-            y_data(cnt) = y_data(cnt - 1)
+            ' Repeats the last sample into slot start + cnt, so the data must hold at least
+            ' start + cnt + 1 values. A cnt of 0 at start 0 reads index -1 and ends in the catch.
+            y_data(start + cnt) = y_data(start + cnt - 1)
 
-            Me.waveDSO.Plots(index).PlotY(y_data)
+            ' When zoomed, the window from Left is drawn from X 0, as ZoomInPlot draws it.
+            Me.waveDSO.Plots(index).PlotY(y_data, start, y_data.Length - start, 0, 1)
             Me.lsvStatus.Items(index).SubItems(3).Text = GetDsoValue(index, offs) + "V"
 
 
@@ -73,10 +74,10 @@ Partial Public Class frmGDS
                 CType(waveDSO.YAxes(0).CustomDivisions(index + 1), NationalInstruments.UI.ScaleCustomDivision).LabelVisible = True
 
                 CType(waveDSO.YAxes(0).CustomDivisions(index + 1), NationalInstruments.UI.ScaleCustomDivision).LabelForeColor = waveDSO.Plots(index).LineColor
-                ' Divisions 12 and 13 are the shared edge markers; hide them once this trace is
-                ' back in range.
-                CType(waveDSO.YAxes(0).CustomDivisions(12), NationalInstruments.UI.ScaleCustomDivision).LabelVisible = False
-                CType(waveDSO.YAxes(0).CustomDivisions(13), NationalInstruments.UI.ScaleCustomDivision).LabelVisible = False
+                ' Divisions 12 and 13 are the shared edge markers; each is hidden once no other
+                ' trace is left past its edge.
+                If Not Enumerable.Range(1, g_TraceCollection.Count).Any(Function(k) k <> index + 1 AndAlso g_TraceCollection(k).Pos <= -98) Then CType(waveDSO.YAxes(0).CustomDivisions(12), NationalInstruments.UI.ScaleCustomDivision).LabelVisible = False
+                If Not Enumerable.Range(1, g_TraceCollection.Count).Any(Function(k) k <> index + 1 AndAlso g_TraceCollection(k).Pos >= 98) Then CType(waveDSO.YAxes(0).CustomDivisions(13), NationalInstruments.UI.ScaleCustomDivision).LabelVisible = False
             Else
                 Me.trackPlot.Visible = False
                 If offs >= 98 Then
@@ -196,12 +197,12 @@ Partial Public Class frmGDS
             Else
                 start = 0
             End If
-            For i = start To len - 1
+            For i = start To start + len - 1
                 y_data(i) = y_data(i) + trackPlot.Value + diff
             Next
-            y_data(len) = y_data(len - 1)
+            y_data(start + len) = y_data(start + len - 1)
             CType(waveDSO.YAxes(0).CustomDivisions(index + 1), NationalInstruments.UI.ScaleCustomDivision).Value = trackPlot.Value + diff
-            waveDSO.Plots(index).PlotY(y_data)
+            waveDSO.Plots(index).PlotY(y_data, start, y_data.Length - start, 0, 1)
             g_TraceCollection(index + 1).VShift = trackPlot.Value - start + diff
             Me.lsvStatus.Items(index).SubItems(3).Text = GetDsoValue(index, trackPlot.Value + diff) + "V"
 
@@ -279,8 +280,7 @@ Partial Public Class frmGDS
             lsvStatus.Items(index).SubItems(2).Text = ShowSingle(iScopeTimebase) + "S"
 
         Else
-            ' The sampling period is read from the selected trace, not from index.
-            Dim iscopeTimebase As Double = g_TraceCollection(g_iSelectPlot + 1).ReadStatusInfo("Sampling Period")
+            Dim iscopeTimebase As Double = g_TraceCollection(index + 1).ReadStatusInfo("Sampling Period")
             ' Record duration over 10: 25000 samples at 4E-9 S gives 1E-5 S.
             str5 = iDataLen * iscopeTimebase / CDbl((10))
             lsvStatus.Items(index).SubItems(2).Text = PutD(CDbl(str5)) + "S"

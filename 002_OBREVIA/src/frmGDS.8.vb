@@ -124,8 +124,8 @@ Partial Public Class frmGDS
                     waveDSO.YAxes(0).CustomDivisions(g_iSelectPlot + 1).Value = iPos
                 End If
 
-                g_TraceCollection.Item(g_iSelectPlot + 1).Left()
-                g_TraceCollection.Item(g_iSelectPlot + 1).Right()
+                g_TraceCollection.Item(g_iSelectPlot + 1).Left = g_dXPlotPos
+                g_TraceCollection.Item(g_iSelectPlot + 1).Right = g_dXPlotPos + g_dPlotLen
 
                 UpdateTimeBase(g_iSelectPlot, iDataLen)
             End If
@@ -167,8 +167,10 @@ Partial Public Class frmGDS
 
             iXrange = g_PlotXRange(index)
 
-            ' With a range value of 1, the plot and its window are left unchanged.
+            ' With a range value of 1, the plot and its window are left unchanged and the zoom
+            ' button is disabled.
             If iXrange = 1 Then
+                pbRoomIn.Enabled = False
                 Exit Sub
             Else
 

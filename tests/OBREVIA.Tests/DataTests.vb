@@ -97,6 +97,18 @@ Public Class DataTests
     End Sub
 
     ''' <summary>
+    ''' Writes name in dir as a Fast file with the header of w1.csv there, for a record of n samples
+    ''' (sample i is i Mod 50) taken at the given sampling period, and returns its path.
+    ''' </summary>
+    Private Shared Function Record(ByVal dir As String, ByVal name As String, ByVal n As Integer, ByVal period As String) As String
+        Dim head As String() = File.ReadAllLines(Path.Combine(dir, "w1.csv"))
+        head = head.Take(Array.IndexOf(head, "Waveform Data,") + 1).Select(Function(l) If(l.StartsWith("Memory Length,"), "Memory Length," & n & ",", If(l.StartsWith("Sampling Period,"), "Sampling Period," & period & ",", l))).ToArray()
+        Dim f As String = Path.Combine(dir, name)
+        File.WriteAllText(f, String.Join(vbCrLf, head.Concat(Enumerable.Range(0, n).Select(Function(i) (i Mod 50) & ","))) & vbCrLf)
+        Return f
+    End Function
+
+    ''' <summary>
     ''' 1K: each checked channel is read (Read2KData and the status queries), plotted on the
     ''' 4000-point axis and listed with its settings; the progress bars end full.
     ''' </summary>
@@ -230,6 +242,26 @@ Public Class DataTests
             Assert.Equal(0, h.Ui(Function() h.Form.cmCH2.MenuItems.Count))
             h.Click(h.Form.pbRoomIn)
             Assert.Equal({4000.0, 2500.0}, {XMax(h, 2), XMax(h, 3)})
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Traces zoomed together each show the time per division of their own sampling period; a
+    ''' zoomed trace moved with a long record loaded later moves its whole window.
+    ''' </summary>
+    <Fact>
+    Public Sub ZoomedTracesKeepTheirOwnTimeBaseAndMoveWhole()
+        Using h As FormHost = ReadData("1k", 1)
+            Dim dir As String = NewFolder()
+            ClickWithFile(h, h.Form.pbSave, Path.Combine(dir, "w.csv"))
+            ClickWithFile(h, h.Form.pbLoadData, Record(dir, "slow.csv", 4000, "4E-06"))
+            RightClickChoose(h, h.Form.gbH, h.Form.cmCH2, 0)
+            h.Click(h.Form.pbRoomIn)
+            Assert.Equal({"500uS", "1mS"}, {Row(h, 0)(2), Row(h, 1)(2)})
+            ClickWithFile(h, h.Form.pbLoadData, Record(dir, "long.csv", 100000, "2E-06"))
+            RightClickChoose(h, h.Form.pbWaveUp, h.Form.cmCH, 0)
+            h.Click(h.Form.pbWaveUp)
+            Assert.Equal(Values(h.Scope.Samples(1), 5, 750, 2500), Plot(h, 0, 2500))
         End Using
     End Sub
 
