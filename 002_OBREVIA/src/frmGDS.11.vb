@@ -28,8 +28,9 @@ Partial Public Class frmGDS
 #Region "MeasurementTrace"
 
     Private Sub pbSaveAsTxt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pbSaveAsTxt.Click
+        Dim w As Boolean
+        Dim str As StreamWriter = Nothing
         Try
-            Dim w As Boolean
             If Me.bWorking = True Then
                 w = True
             Else
@@ -44,7 +45,9 @@ Partial Public Class frmGDS
                 Me.ReadThread.Join()
             End If
             dlgSave.Filter = "TXT (*.txt)|*.txt"
-            dlgSave.ShowDialog()
+            ' Cleared so that the name of an earlier save is not written again unasked.
+            dlgSave.FileName = ""
+            If dlgSave.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Try
 
             Dim i As Integer
             Dim sC As String
@@ -53,7 +56,7 @@ Partial Public Class frmGDS
 
             u = dlgSave.FileName
             If u.Length = 0 Then
-                Exit Sub
+                Exit Try
             End If
 
             Me.g_DSO.Open()
@@ -79,19 +82,23 @@ Partial Public Class frmGDS
                 s = s + "Vpp:" + ToUnit(Me.g_DSO.SendCmd(":MEAS:VPP", True).Trim(), UnitType.g_Vol) + Chr(0) + Chr(0) + Chr(0) + vbCrLf
             Next
             ' ASCII encoding; any character outside ASCII is written as "?".
-            Dim str As New StreamWriter(u, False, System.Text.Encoding.ASCII)
+            str = New StreamWriter(u, False, System.Text.Encoding.ASCII)
             str.Write(s)
             str.Close()
             Me.g_DSO.Close()
 
-            If w = True Then
-                Me.bRead = True
-                Me.bWorking = True
-                Me.pbRead_Click(Nothing, Nothing)
-            End If
-
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
+            If Not str Is Nothing Then str.Close()
+            Me.g_DSO.Close()
         End Try
+
+        ' Reading is restarted on every way out: a save, a cancelled dialog and an error.
+        If w = True Then
+            Me.bRead = True
+            Me.bWorking = True
+            Me.pbRead_Click(Nothing, Nothing)
+        End If
 
     End Sub
 
@@ -144,8 +151,9 @@ Partial Public Class frmGDS
             End If
 
         Catch ex As Exception
-            ' Reading is restarted on failure too, so a failed copy does not leave continuous
-            ' reading stopped.
+            ' The scope is closed and reading restarted on failure too, so a failed copy does not
+            ' leave the connection open or continuous reading stopped.
+            Me.g_DSO.Close()
             If w = True Then
                 Me.bRead = True
                 Me.bWorking = True
@@ -264,13 +272,15 @@ Partial Public Class frmGDS
                 For i As Integer = 1 To g_TraceCollection.Count
                     If g_CBCollection(i).Visible = True Then
                         cmCH2.MenuItems.Add("Trace " + i.ToString, New EventHandler(AddressOf CM2MenuItem_Click))
-                        visCount += 1
                     End If
                 Next
             End If
             ' g_iSelectPlot is a 0-based menu index; the same value + 1 indexes g_TraceCollection.
             cmCH2.MenuItems(g_iSelectPlot).Checked = True
-
+            ' Blue means more than one trace is checked in the menu, as in CM2MenuItem_Click.
+            For i As Integer = 0 To cmCH2.MenuItems.Count - 1
+                If cmCH2.MenuItems(i).Checked = True Then visCount += 1
+            Next
 
             If visCount > 1 Then
                 gbH.BackColor = Color.Blue
@@ -363,20 +373,23 @@ Partial Public Class frmGDS
             Dim sTmp() As String
             Dim sLine As String
 
-            ' g_iCmdCnt must equal the number of items already in lsvCmd, because Items.Item(j)
-            ' has to address the item just added. New lines are appended after the existing ones.
+            ' g_iCmdCnt must equal the number of items already in lsvCmd, since j counts on from
+            ' it. New lines are appended after the existing ones.
             j = g_iCmdCnt
 
             For Each sLine In sAry
                 If sLine.Length > 0 Then
                     ' Each line needs at least four "^"-separated fields: the item text and three
-                    ' subitems. A shorter line throws, and the error is shown in a message box.
+                    ' subitems. A shorter line throws before its row is added, and the error is
+                    ' shown in a message box; the rows added before it stay counted.
                     sTmp = Split(sLine, "^")
-                    lsvCmd.Items.Add(sTmp(0))
+                    Dim item As New ListViewItem(sTmp(0))
                     For i = 1 To 3
-                        lsvCmd.Items.Item(j).SubItems.Add(sTmp(i))
+                        item.SubItems.Add(sTmp(i))
                     Next
+                    lsvCmd.Items.Add(item)
                     j += 1
+                    g_iCmdCnt = j
                 End If
             Next
 

@@ -69,6 +69,16 @@ Public Class ImageTests
         h.Ui(Sub() XSetInputFocus(CType(X11.GetField("DisplayHandle", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing), IntPtr), h.Form.Handle, 2, IntPtr.Zero))
     End Sub
 
+    ''' <summary>Waits for the save file dialog and cancels it.</summary>
+    Private Shared Sub CancelFileDialog(ByVal h As FormHost)
+        Dim dlg As Form = Nothing
+        FormHost.WaitFor(Function()
+                             dlg = h.Ui(Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogForm" AndAlso f.Visible))
+                             Return dlg IsNot Nothing
+                         End Function)
+        h.Ui(Sub() CType(dlg.CancelButton, Button).PerformClick())
+    End Sub
+
     Private Shared Function TempFile(ByVal ext As String) As String
         Return Path.Combine(Path.GetTempPath(), "img-" & Guid.NewGuid().ToString("N") & "." & ext)
     End Function
@@ -292,6 +302,46 @@ Public Class ImageTests
                 h.Click(h.Form.pbCopyTxt)
                 Dim copied As String = h.Ui(Function() Clipboard.GetText())
                 Assert.Equal(IO.File.ReadAllText(file).Replace(New String(Chr(0), 3), "   "), copied)
+            Finally
+                IO.File.Delete(file)
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Saving the measurements while a 1K is read again and again: a cancelled dialog writes
+    ''' nothing, not even to the file saved before; a file that cannot be written is reported in a
+    ''' message box; reading goes on after each.
+    ''' </summary>
+    <Fact>
+    Public Sub SavingMeasurementsHonoursCancelReportsErrorsAndReadingGoesOn()
+        Using h As FormHost = Open("1k")
+            Dim file As String = TempFile("txt")
+            Dim readingGoesOn As Action = Sub()
+                                              Dim n As Integer = Outputs(h)
+                                              FormHost.WaitFor(Function() Outputs(h) > n + 1)
+                                          End Sub
+            Try
+                h.Click(h.Form.pbRead)
+                h.ClickAsync(h.Form.pbSaveAsTxt)
+                h.AcceptFileDialog(file)
+                FormHost.WaitFor(Function() IO.File.Exists(file))
+                readingGoesOn()
+                IO.File.WriteAllText(file, "kept")
+                h.ClickAsync(h.Form.pbSaveAsTxt)
+                CancelFileDialog(h)
+                readingGoesOn()
+                Assert.Equal("kept", IO.File.ReadAllText(file))
+                h.ClickAsync(h.Form.pbSaveAsTxt)
+                h.AcceptFileDialog("/proc/measurements.txt")
+                Dim box As Form = Nothing
+                FormHost.WaitFor(Function()
+                                     box = h.Ui(Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm"))
+                                     Return box IsNot Nothing
+                                 End Function)
+                h.Ui(Sub() box.Close())
+                readingGoesOn()
+                h.Click(h.Form.pbStopRead)
             Finally
                 IO.File.Delete(file)
             End Try
