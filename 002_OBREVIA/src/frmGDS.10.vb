@@ -191,6 +191,7 @@ Partial Public Class frmGDS
             End Select
         End While
 
+        xmlReader.Close()
         xmlReader = Nothing
 
 
@@ -735,7 +736,7 @@ Partial Public Class frmGDS
                 bRec = False
                 ' The capturer must be stopped before strTmpFile is copied, since it writes the
                 ' file until then. The copy overwrites any existing file of that name. Exceptions
-                ' here are discarded.
+                ' here go to the message list.
                 Capturer.Stop()
                 Capturer = Nothing
                 barRec.Value = 0
@@ -752,14 +753,19 @@ Partial Public Class frmGDS
                 strRecName = dlgSave.FileName
 
                 System.IO.File.Copy(strTmpFile, strRecName, True)
-                System.IO.File.Delete(strTmpFile)
-                System.IO.File.Delete(System.IO.Path.GetTempPath & "Temp.wme")
-                pbRec.Enabled = True
-                pbRecStop.Enabled = False
                 Dim fInfo As New System.IO.FileInfo(strRecName)
                 AddMsg(7)
             End If
+            ' A cancelled dialog discards the recording; either way a new one can be started.
+            System.IO.File.Delete(strTmpFile)
+            System.IO.File.Delete(System.IO.Path.GetTempPath & "Temp.wme")
+            pbRec.Enabled = True
+            pbRecStop.Enabled = False
         Catch ex
+            ' A failed copy is reported and keeps strTmpFile; a new recording can be started.
+            listMsg.Items.Add(ex.Message)
+            pbRec.Enabled = True
+            pbRecStop.Enabled = False
         End Try
 
 
@@ -901,11 +907,11 @@ Partial Public Class frmGDS
         Dim nSize As Long
         Dim LengthP As String
 
-        nSize = lFileSize / 1024
+        nSize = lFileSize \ 1024
         If nSize < 1 Then
             LengthP = lFileSize.ToString & " Byte"
         Else
-            nSize = lFileSize / (1024 * 1024)
+            nSize = lFileSize \ (1024 * 1024)
             If nSize < 1 Then
                 LengthP = (lFileSize / 1024).ToString & " KB"
             Else

@@ -232,7 +232,8 @@ Public Class ImageTests
 
     ''' <summary>
     ''' Record (1K) records the form while the image is read; after Stop recording the file chosen
-    ''' holds the frames, each a picture of the form.
+    ''' holds the frames, each a picture of the form. A recording whose save is cancelled leaves
+    ''' Record ready for the next one.
     ''' </summary>
     <Fact>
     Public Sub RecordWritesFramesOfTheFormWhileReading()
@@ -257,6 +258,10 @@ Public Class ImageTests
                 End Using
                 Assert.Equal({"Started", "Recording", "Recording saved", "Stopped"}, Messages(h))
                 Assert.True(h.Ui(Function() h.Form.pbRec.Enabled AndAlso Not h.Form.pbRecStop.Enabled))
+                h.Click(h.Form.pbRec)
+                h.ClickAsync(h.Form.pbRecStop)
+                CancelFileDialog(h)
+                FormHost.WaitFor(Function() h.Ui(Function() h.Form.pbRec.Enabled AndAlso Not h.Form.pbRecStop.Enabled), 5)
             Finally
                 IO.File.Delete(file)
             End Try
