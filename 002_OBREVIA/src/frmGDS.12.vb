@@ -827,6 +827,8 @@ Partial Public Class frmGDS
     End Sub
 
     Private Sub pbTraceForm_Click(ByVal sender As Object, ByVal e As EventArgs) Handles pbTraceForm.Click
+        ' DeleteLA empties g_TraceCollection; until traces are read again there is nothing to show.
+        If g_TraceCollection.Count = 0 Then Return
         ' A VB Collection is indexed from 1, so the zero-based plot index is shifted by one.
         frmTrace.trace = g_TraceCollection(g_iSelectPlot + 1)
         frmTrace.ShowDialog()
@@ -908,8 +910,8 @@ Partial Public Class frmGDS
         Dim i As Integer
 
         g_LMTraceCollection.Clear()
-        ' g_TraceCollection is cleared too, so pbTraceForm_Click has nothing to index until traces
-        ' are read again.
+        ' g_TraceCollection is cleared too, so pbTraceForm_Click shows nothing until traces are
+        ' read again.
         g_TraceCollection.Clear()
         g_LATrace = Nothing
         For i = 0 To Me.waveLA.Plots.Count - 1

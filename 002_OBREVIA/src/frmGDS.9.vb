@@ -433,6 +433,7 @@ Partial Public Class frmGDS
                     End If
             End Select
         End While
+        xtr.Close()
         xtr = Nothing
     End Sub
     Private Sub treeCmd_AfterSelect(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles treeCmd.AfterSelect
