@@ -74,11 +74,11 @@ Partial Public Class frmGDS
 
 #Region "Read Image"
     ''' <summary>
-    ''' Runs until bRead or bWorking goes False. A missing bitmap or an exception closes the port
-    ''' and calls this method again as a nested restart.
+    ''' Runs until bRead or bWorking goes False. A missing bitmap closes and opens the port again
+    ''' and reading goes on, so it resumes when the scope answers again. An exception (a port that
+    ''' cannot be opened) closes the port, shows its message and ends the read as Stop does.
     ''' </summary>
     Private Sub ReadImg()
-        Dim bError As Boolean = False
         Dim ex As Exception
 
         Try
@@ -100,8 +100,9 @@ Partial Public Class frmGDS
                 End If
                 g_bmpDSO = g_DSO.ReadImg()
                 If g_bmpDSO Is Nothing Then
-                    bError = True
-                    Exit While
+                    g_DSO.Close()
+                    g_DSO.Open(g_iSelectDSO)
+                    Continue While
                 End If
 
                 bConnect = True
@@ -122,10 +123,10 @@ Partial Public Class frmGDS
                 End If
             End While
             g_DSO.Close()
-            If bError Then ReadImg()
         Catch ex
             g_DSO.Close()
-            ReadImg()
+            listMsg.Items.Add(ex.Message)
+            pbStopRead_Click(Nothing, Nothing)
         End Try
     End Sub
 	Private Sub pictureDSO_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pictureDSO.Paint

@@ -76,7 +76,8 @@ Public Class ImageTests
     ''' <summary>
     ''' A 1K scope is read again and again until Stop; the picture is the stand-in's screen (234
     ''' rows, the last one repeated below). Start and Stop go to the message list, which the tab
-    ''' keeps when the user leaves it and comes back.
+    ''' keeps when the user leaves it and comes back. With the scope gone, Read ends with the
+    ''' port's message and Read is enabled again.
     ''' </summary>
     <Fact>
     Public Sub ReadShows1KScreenAgainAndAgainUntilStop()
@@ -104,6 +105,14 @@ Public Class ImageTests
             Assert.Empty(Messages(h))
             h.SelectTab(1)
             Assert.Equal({"Started", "Stopped"}, Messages(h))
+
+            h.Scope.Stop()
+            h.Click(h.Form.pbRead)
+            FormHost.WaitFor(Function() h.Ui(Function() h.Form.pbRead.Enabled))
+            Dim msgs As String() = Messages(h)
+            Assert.Equal({"Started", "Stopped", "Started"}, msgs.Take(3))
+            Assert.NotEmpty(msgs(3))
+            Assert.Equal({"Stopped"}, msgs.Skip(4))
         End Using
     End Sub
 
