@@ -293,6 +293,8 @@ Partial Public Class frmGDS
         Dim sFilePath As String
         Dim sVals(16) As String
         sFilePath = Application.StartupPath & "\LA.dat"
+        ' Without LA.dat (InitLA could not make it) the positions are those kept in g_LAPos.
+        If Not File.Exists(sFilePath) Then Return g_LAPos
 
         ' Positions are stored as one comma-separated string. Each entry is later converted to
         ' Integer, so a non-numeric entry throws InvalidCastException.
@@ -312,6 +314,8 @@ Partial Public Class frmGDS
             str1 = str1 & sLAs(i) & ","
         Next
         str1 = str1 & sLAs(sLAs.Length - 1)
+        ' Without LA.dat (InitLA could not make it) the positions stay in g_LAPos only.
+        If Not File.Exists(Application.StartupPath & "\LA.dat") Then Exit Sub
 
         Using fs As FileStream = File.Open(Application.StartupPath & "\LA.dat", FileMode.Open)
             formatter.Serialize(fs, str1)
@@ -324,6 +328,7 @@ Partial Public Class frmGDS
         Dim sFilePath As String
         Dim sVals(16) As String
         sFilePath = Application.StartupPath & "\LA.dat"
+        If Not File.Exists(sFilePath) Then Return g_LAPos(la)
 
         Using fs As FileStream = File.Open(sFilePath, FileMode.Open)
             sVals = Split(formatter.Deserialize(fs), ",")

@@ -57,13 +57,17 @@ Partial Public Class frmGDS
         ' missing file gets the defaults.
         If Not File.Exists(strFileName) Then
             Dim ser As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
-            ' If the startup folder cannot be written, File.Create throws and the exception leaves
-            ' the constructor.
-            Using fs As FileStream = File.Create(strFileName)
-                ' The whole list is serialized as one String, not as 16 numbers. A reader must
-                ' deserialize a String and split it on commas.
-                ser.Serialize(fs, "5,10,15,20,25,30,35,40,45,50,55,60,65,70,75,80")
-            End Using
+            ' If the startup folder cannot be written, File.Create throws and the defaults are
+            ' kept in g_LAPos for this run instead, which ReadLAPos and WriteLAPos then use.
+            Try
+                Using fs As FileStream = File.Create(strFileName)
+                    ' The whole list is serialized as one String, not as 16 numbers. A reader must
+                    ' deserialize a String and split it on commas.
+                    ser.Serialize(fs, "5,10,15,20,25,30,35,40,45,50,55,60,65,70,75,80")
+                End Using
+            Catch ex As Exception
+                g_LAPos = Split("5,10,15,20,25,30,35,40,45,50,55,60,65,70,75,80", ",")
+            End Try
         End If
         ' This is set whether the file was just created or already existed.
         g_LAActive = True

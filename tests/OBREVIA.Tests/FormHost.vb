@@ -14,8 +14,8 @@ Public NotInheritable Class FormHost
     Public Scope As ScopeSim.Scope
     Private m_thread As Thread
 
-    Public Sub New(Optional ByVal personality As String = Nothing)
-        RunFromProgramFolder()
+    Public Sub New(Optional ByVal personality As String = Nothing, Optional ByVal folder As String = Nothing)
+        RunFromProgramFolder(folder)
         If personality IsNot Nothing Then Scope = StartScope(personality)
         Dim shown As New ManualResetEventSlim
         Dim failure As Exception = Nothing
@@ -60,10 +60,11 @@ Public NotInheritable Class FormHost
     ''' The test host was started as the SDK's testhost, so Application.StartupPath (the folder of
     ''' the first command-line argument), where the program and the driver look for their data
     ''' files (FWCMD-*.xml, ...), is not the program's folder. This makes it the tests' output
-    ''' folder, which holds the program and its files (under Mono, which these tests run on).
+    ''' folder, which holds the program and its files (under Mono, which these tests run on), or
+    ''' the folder given.
     ''' </summary>
-    Public Shared Sub RunFromProgramFolder()
-        mono_runtime_set_main_args(1, {IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "OBREVIA.exe")})
+    Public Shared Sub RunFromProgramFolder(Optional ByVal folder As String = Nothing)
+        mono_runtime_set_main_args(1, {IO.Path.Combine(If(folder, AppDomain.CurrentDomain.BaseDirectory), "OBREVIA.exe")})
     End Sub
 
     <Runtime.InteropServices.DllImport("__Internal")>

@@ -172,6 +172,37 @@ Public Class LATests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Installed in a folder the user cannot write (immutable here, as the tests run as root),
+    ''' where LA.dat cannot be made, the program starts, plots the channels at the default
+    ''' positions and keeps a moved channel's position for the run.
+    ''' </summary>
+    <Fact>
+    Public Sub InAFolderItCannotWriteTheChannelsKeepTheirPositionsForTheRun()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "ro-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        Process.Start("chattr", "+i " & dir).WaitForExit()
+        Try
+            Using h As New FormHost("2ka", dir)
+                Read(h)
+                Assert.Equal(5 - 90, h.Ui(Function() h.Form.YLA.CustomDivisions(0).Value))
+                Assert.Equal(80 - 90, h.Ui(Function() h.Form.YLA.CustomDivisions(15).Value))
+                h.Ui(Sub() h.Form.cmLA.Items(3).PerformClick())
+                h.Ui(Sub()
+                         h.Form.tbLA.Value = 42
+                         GetType(TrackBar).GetMethod("OnScroll", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(h.Form.tbLA, {EventArgs.Empty})
+                     End Sub)
+                h.Click(h.Form.pbRead)
+                Assert.Equal(42, h.Ui(Function() h.Form.YLA.CustomDivisions(3).Value))
+                Assert.False(File.Exists(Path.Combine(dir, "LA.dat")))
+            End Using
+        Finally
+            Process.Start("chattr", "-i " & dir).WaitForExit()
+            Directory.Delete(dir)
+            FormHost.RunFromProgramFolder()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub TheToolbarZoomsPansPlacesTheCursorAndRestoresTheView()
         Using h As New FormHost("2ka")
