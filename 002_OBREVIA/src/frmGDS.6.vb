@@ -239,77 +239,85 @@ Partial Public Class frmGDS
         Dim bDataSave As Boolean = False
         Dim path As String = g_LAFile 'just refer to the stored file in the global variable
         ' An empty file name writes nothing, but the progress controls are still hidden and the
-        ' form re-enabled below.
-        If (path.Length) Then
-            Dim sw As StreamWriter
-            ' False overwrites any existing file, and the text is written as ASCII.
-            sw = New StreamWriter(path, False, System.Text.Encoding.ASCII)
-            Dim wline As String
-            wline = "Format,2.0A" + vbCrLf
+        ' form re-enabled below, on the UI thread. A failure shows its message, and the writer
+        ' is closed all the same.
+        Try
+            If (path.Length) Then
+                ' False overwrites any existing file, and the text is written as ASCII.
+                Using sw As StreamWriter = New StreamWriter(path, False, System.Text.Encoding.ASCII)
+                    Dim wline As String
+                    wline = "Format,2.0A" + vbCrLf
 
-            sw.Write(wline)
-            wline = GWriteLAInfoString("Memory Length", sw)
-            wline = GWriteLAInfoString("Trigger Level", sw)
-            wline = GWriteLAInfoString("Source", sw)
-            wline = GWriteLAInfoString("Label", sw)
-            wline = GWriteLAInfoString("Probe Ratio", sw)
-            wline = GWriteLAInfoString("Vertical Units", sw)
-            wline = GWriteLAInfoString("Vertical Scale", sw)
-            wline = GWriteLAInfoString("Vertical Position", sw)
-            wline = GWriteLAInfoString("Horizontal Units", sw)
-            wline = GWriteLAInfoString("Horizontal Scale", sw)
-            wline = GWriteLAInfoString("Horizontal Position", sw)
-            wline = GWriteLAInfoString("Horizontal Mode", sw)
-            wline = GWriteLAInfoString("Sampling Period", sw)
-            wline = GWriteLAInfoString("Firmware", sw)
-            wline = GWriteLAInfoString("Time", sw)
-            'remark don't need label write as we use that from CH#
-            sw.Write("Mode,Detai,Mode,Detail,Mode,Detail,Mode,Detail,Mode,Detail" + vbCrLf)
-            sw.Write("Waveform Data,,Waveform Data,,Waveform Data,,Waveform Data,,Waveform Data" + vbCrLf)
+                    sw.Write(wline)
+                    wline = GWriteLAInfoString("Memory Length", sw)
+                    wline = GWriteLAInfoString("Trigger Level", sw)
+                    wline = GWriteLAInfoString("Source", sw)
+                    wline = GWriteLAInfoString("Label", sw)
+                    wline = GWriteLAInfoString("Probe Ratio", sw)
+                    wline = GWriteLAInfoString("Vertical Units", sw)
+                    wline = GWriteLAInfoString("Vertical Scale", sw)
+                    wline = GWriteLAInfoString("Vertical Position", sw)
+                    wline = GWriteLAInfoString("Horizontal Units", sw)
+                    wline = GWriteLAInfoString("Horizontal Scale", sw)
+                    wline = GWriteLAInfoString("Horizontal Position", sw)
+                    wline = GWriteLAInfoString("Horizontal Mode", sw)
+                    wline = GWriteLAInfoString("Sampling Period", sw)
+                    wline = GWriteLAInfoString("Firmware", sw)
+                    wline = GWriteLAInfoString("Time", sw)
+                    'remark don't need label write as we use that from CH#
+                    sw.Write("Mode,Detail,Mode,Detail,Mode,Detail,Mode,Detail,Mode,Detail" + vbCrLf)
+                    sw.Write("Waveform Data,,Waveform Data,,Waveform Data,,Waveform Data,,Waveform Data" + vbCrLf)
 
-            Dim x As Double
-            Dim dTime As Double
-            Dim index As Integer
-            Dim sPeriod As Double
-            Dim sTime As Double
-            Dim iNum As Integer = CInt(g_LATrace.ReadStatusInfo("Memory Length"))
-            sPeriod = CDbl(g_LATrace.ReadStatusInfo("Sampling Period"))
-            sTime = CDbl(g_LATrace.ReadStatusInfo("Horizontal Position"))
-            Dim sMultiData As String = ""
-            Dim iTempCnt As Integer = 0
-            ' The first sample sits one period before the left half of the record, so the capture
-            ' is centred on the horizontal position. For example, 1000 points at 1e-6 s with
-            ' position 0 start at -501e-6 s.
-            x = (-1 * iNum / 2 - 1) * sPeriod + sTime   'center at scope #
-            Dim iDataSerialCnt As Integer
-            If g_DSO.getDSOType = 13 Then
-                iDataSerialCnt = 2
-            Else
-                iDataSerialCnt = 4
-            End If
-            Dim sDisplay As String = g_LATrace.ReadStatusInfo("Display")
-            Dim iDsp As Integer = sDisplay.Length
-            For index = 0 To iNum - 1
-                dTime = (x + index * sPeriod)
-                sMultiData += WriteLAData(index, dTime, iDataSerialCnt, sDisplay)
-                iTempCnt = iTempCnt + 1
-                ' Rows are buffered and written every 1000 samples, and progress is raised at each
-                ' flush. With 25000 points, the first flush reports about 4 percent and 1000 rows.
-                ' The leftover rows that do not fill a block are written after the loop.
-                If iTempCnt = 1000 Then
+                    Dim x As Double
+                    Dim dTime As Double
+                    Dim index As Integer
+                    Dim sPeriod As Double
+                    Dim sTime As Double
+                    Dim iNum As Integer = CInt(g_LATrace.ReadStatusInfo("Memory Length"))
+                    sPeriod = CDbl(g_LATrace.ReadStatusInfo("Sampling Period"))
+                    sTime = CDbl(g_LATrace.ReadStatusInfo("Horizontal Position"))
+                    Dim sMultiData As String = ""
+                    Dim iTempCnt As Integer = 0
+                    ' The first sample sits one period before the left half of the record, so the
+                    ' capture is centred on the horizontal position. For example, 1000 points at
+                    ' 1e-6 s with position 0 start at -501e-6 s.
+                    x = (-1 * iNum / 2 - 1) * sPeriod + sTime   'center at scope #
+                    Dim iDataSerialCnt As Integer
+                    If g_DSO.getDSOType = 13 Then
+                        iDataSerialCnt = 2
+                    Else
+                        iDataSerialCnt = 4
+                    End If
+                    Dim sDisplay As String = g_LATrace.ReadStatusInfo("Display")
+                    Dim iDsp As Integer = sDisplay.Length
+                    For index = 0 To iNum - 1
+                        dTime = (x + index * sPeriod)
+                        sMultiData += WriteLAData(index, dTime, iDataSerialCnt, sDisplay)
+                        iTempCnt = iTempCnt + 1
+                        ' Rows are buffered and written every 1000 samples, and progress is raised
+                        ' at each flush. With 25000 points, the first flush reports about 4 percent
+                        ' and 1000 rows. The leftover rows that do not fill a block are written
+                        ' after the loop.
+                        If iTempCnt = 1000 Then
+                            sw.Write(sMultiData)
+                            iTempCnt = 0
+                            sMultiData = ""
+                            RaiseEvent LoadLAEvent(100 * index / iNum, index + 1)
+                        End If
+                    Next
                     sw.Write(sMultiData)
-                    iTempCnt = 0
-                    sMultiData = ""
-                    RaiseEvent LoadLAEvent(100 * index / iNum, index + 1)
-                End If
-            Next
-            sw.Write(sMultiData)
-            sw.Close()
-            bDataSave = True
-        End If
-        lblProcess.Visible = False
-        pBarLoadLA.Visible = False
-        Me.Enabled = True
+                End Using
+                bDataSave = True
+            End If
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+        Finally
+            Me.BeginInvoke(New MethodInvoker(Sub()
+                                                 lblProcess.Visible = False
+                                                 pBarLoadLA.Visible = False
+                                                 Me.Enabled = True
+                                             End Sub))
+        End Try
         Return (bDataSave)
     End Function
     Private Sub SaveLA()

@@ -90,6 +90,7 @@ Public Class LATests
     <Fact>
     Public Sub SaveWritesTheChannelsAndImportPlotsThemBack()
         Dim file As String = Path.Combine(Path.GetTempPath(), "la_" & Guid.NewGuid().ToString("N") & ".csv")
+        Dim dir As String = file.Replace(".csv", "")
         Try
             Using h As New FormHost("2ka")
                 Read(h)
@@ -100,11 +101,15 @@ Public Class LATests
                     plots.Add(PlotData(h, p))
                 Next
 
+                ' The save's worker thread leaves the form to its own thread.
+                Dim offThread As Boolean = False
+                h.Ui(Sub() AddHandler h.Form.EnabledChanged, Sub() offThread = offThread Or h.Form.InvokeRequired)
                 h.Ui(Sub() h.Form.lblProcess.Text = "")
                 h.ClickAsync(h.Form.pbSave)
                 h.AcceptFileDialog(file)
                 ' The form is enabled until the dialog's loop ends: wait for the last row count too.
                 FormHost.WaitFor(Function() h.Ui(Function() h.Form.Enabled And Not h.Form.pBarLoadLA.Visible And h.Form.lblProcess.Text = "10000"))
+                Assert.False(offThread)
                 Dim lines As String() = IO.File.ReadAllLines(file)
                 Assert.Equal("Format,2.0A", lines(0))
                 Assert.StartsWith("Source,CH1,Source,CH2,Source,CH3,Source,CH4,Source,D15,D14,", lines(3))
@@ -133,6 +138,14 @@ Public Class LATests
                 Assert.Equal(x.Minimum, h.Ui(Function() h.Form.XLA.Range.Minimum), 12)
                 Assert.Equal(x.Maximum, h.Ui(Function() h.Form.XLA.Range.Maximum), 12)
 
+                ' A save into a folder that cannot be written brings its message, and the form comes back.
+                Directory.CreateDirectory(dir)
+                Process.Start("chattr", "+i " & dir).WaitForExit()
+                h.ClickAsync(h.Form.pbSave)
+                h.AcceptFileDialog(Path.Combine(dir, "la.csv"))
+                CloseWorkerMessage()
+                FormHost.WaitFor(Function() h.Ui(Function() h.Form.Enabled And Not h.Form.pBarLoadLA.Visible))
+
                 ' A CSV that is no LA file brings no capture: its message, and Save stays off.
                 IO.File.WriteAllText(file, "Format,1.0B" & vbLf)
                 h.ClickAsync(h.Form.pbLAImport)
@@ -143,6 +156,10 @@ Public Class LATests
             End Using
         Finally
             IO.File.Delete(file)
+            If Directory.Exists(dir) Then
+                Process.Start("chattr", "-i " & dir).WaitForExit()
+                Directory.Delete(dir)
+            End If
         End Try
     End Sub
 
