@@ -645,6 +645,7 @@ Partial Public Class frmGDS
             Try
 
                 gdsPort = g_DSO.GetPortList()
+                iPortCnt = 0
                 listDSO.Items.Clear()
 
                 For port = 0 To gdsPort.Count - 1
@@ -662,7 +663,6 @@ Partial Public Class frmGDS
                             listDSO.Refresh()
 
                             ' Each answering port is stored at iPortCnt alongside its list entry.
-                            ' iPortCnt is not reset here, only in InitialFVC.
                             iDSOPort(iPortCnt) = gdsPort(port)
                             iPortCnt = iPortCnt + 1
                         End If
@@ -681,12 +681,13 @@ Partial Public Class frmGDS
         Finally
             ' Finally runs even after an exception, so whatever was found by then is still
             ' selected. g_iSelectDSO gets the port number, not the list index. With no answers,
-            ' the g_strMsg(0) text is added as a list item.
+            ' the g_strMsg(0) text is added as a list item and the selection guard is closed.
             If iPortCnt > 0 Then
                 g_iSelectDSO = iDSOPort(0)
                 listDSO.SelectedIndex = 0
 
             ElseIf iPortCnt = 0 Then
+                g_iSelectDSO = 0
                 listDSO.Items.Add(g_strMsg(0))
             End If
 

@@ -57,8 +57,9 @@ Partial Public Class frmGDS
 		ScanDSO()
 	End Sub
 	Private Sub listDSO_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles listDSO.SelectedIndexChanged
-		' Ignores selection changes until a scan has found at least one instrument.
-		If g_iSelectDSO<=0 Then
+		' Ignores selection changes until a scan has found at least one instrument, and the
+		' selection a new scan clears (index -1, which has no iDSOPort entry).
+		If g_iSelectDSO<=0 Or listDSO.SelectedIndex < 0 Then
 			Return
 		End If
 
