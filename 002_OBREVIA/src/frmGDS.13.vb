@@ -127,6 +127,7 @@ Partial Public Class frmGDS
         ' by the actual read length below.
         Select Case iCHNum
             Case 0
+                g_DSO.Close()
                 Exit Sub
             Case 1
                 iLength = 2000000

@@ -66,9 +66,9 @@ Partial Public Class frmGDS
         Dim xmlReader As New XmlTextReader("FWUI.xml")
         Dim oldstr As String
         oldstr = ""
-        ' Any exception while reading FWUI.xml, such as a missing file, jumps to the Catch. It
-        ' skips everything after the loop too, including creating g_DSO and the checkbox and
-        ' button collections.
+        ' Any exception while reading FWUI.xml, such as a missing file, shows its message, and the
+        ' reader is closed. What follows the loop, including creating g_DSO and the checkbox and
+        ' button collections, runs all the same.
         Try
             Do While xmlReader.Read()
                 ' i holds the last of Name, Caption or Show seen, and j whether the entry sits in
@@ -245,6 +245,12 @@ Partial Public Class frmGDS
                 End Select
 
             Loop
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+        Finally
+            xmlReader.Close()
+        End Try
+        Try
             bConnect = False
             bRec = False
             bWorking = False
@@ -713,8 +719,9 @@ Partial Public Class frmGDS
             For Each s In portName
                 s2 = comPortsKey.GetValue(s).ToString
                 ' The value is a name like "COM12". The text after its first three characters is
-                ' converted to an Integer, giving 12. A remainder that is not a number throws and
-                ' ends the scan.
+                ' converted to an Integer, giving 12. A name whose remainder is not a number is
+                ' skipped, so the ports after it are still probed.
+                If Not IsNumeric(Mid(s2, 4)) Then Continue For
                 i = s2.Substring(3, s2.Length - 3)
                 g_DSO.Port = i
 
@@ -746,6 +753,7 @@ Partial Public Class frmGDS
         Catch ex As Exception
 
         Finally
+            If comPortsKey IsNot Nothing Then comPortsKey.Close()
             If iPortCnt > 0 Then
                 g_iSelectDSO = iDSOPort(0)
                 listDSO.SelectedIndex = 0

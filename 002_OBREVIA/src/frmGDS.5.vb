@@ -96,8 +96,7 @@ Partial Public Class frmGDS
                         barRec.Value = 0
                     End If
                     barRec.Value = barRec.Value + 1
-                    ' .Seconds is only the 0-59 seconds part of the elapsed time, not the total.
-                    lblRec.Text = Format(Now.Subtract(g_RecTime).Seconds, "0.0") & " Seconds"
+                    lblRec.Text = Format(Now.Subtract(g_RecTime).TotalSeconds, "0.0") & " Seconds"
                 End If
                 g_bmpDSO = g_DSO.ReadImg()
                 If g_bmpDSO Is Nothing Then
@@ -264,7 +263,8 @@ Partial Public Class frmGDS
             If g_iTrig = 2 Then Exit While ' Stop This Thread
             ' The trimmed reply is converted to Integer, so a non-numeric reply throws.
             iTrig = g_DSO.SendCmd(strCMD, True).Trim()
-            g_iTrig = iTrig
+            ' Only a g_iTrig still 0 takes the reply, so a stop set meanwhile is kept.
+            Threading.Interlocked.CompareExchange(g_iTrig, iTrig, 0)
             If g_iTrig = 1 Then
                 strData(0) = "1"
                 ' Writes "~tmp" in the current directory to signal that the trigger fired.
@@ -520,10 +520,10 @@ Partial Public Class frmGDS
             ' 20120921
             sStatus = sStatus + "Firmware," + g_DSO.firmware.Trim(vbLf) + vbNewLine
 
-            ' Keeps only the digits and colons of the local long time, so an AM/PM marker is
-            ' dropped.
-            iTmp = Now.ToLongTimeString.Length
-            sTmp = Now.ToLongTimeString
+            ' Keeps only the digits and colons of the time, taken on a 24-hour clock so that no
+            ' AM/PM marker is needed.
+            iTmp = Now.ToString("HH:mm:ss").Length
+            sTmp = Now.ToString("HH:mm:ss")
             sMsg = ""
             For i = 0 To iTmp - 1
                 If IsNumeric(sTmp(i)) Or sTmp(i) = ":" Then
@@ -568,8 +568,8 @@ Partial Public Class frmGDS
             sStatus = sStatus + "FIRMWARE," + g_DSO.firmware + vbNewLine
 
             sStatus = sStatus + "DATE," + Now.ToShortDateString + vbNewLine ' 20120819
-            iTmp = Now.ToLongTimeString.Length
-            sTmp = Now.ToLongTimeString
+            iTmp = Now.ToString("HH:mm:ss").Length
+            sTmp = Now.ToString("HH:mm:ss")
             sMsg = ""
             For i = 0 To iTmp - 1
                 If IsNumeric(sTmp(i)) Or sTmp(i) = ":" Then

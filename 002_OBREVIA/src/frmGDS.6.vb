@@ -585,7 +585,8 @@ Partial Public Class frmGDS
             dlg = dlgSave.ShowDialog()
             If dlg = Windows.Forms.DialogResult.OK Then
                 path = dlgSave.FileName
-                ext = path.Substring(path.Length - 3, 3)
+                ' Lower case, so "WAVE.CSV" or "wave.PNG" picks its branch as well.
+                ext = path.Substring(path.Length - 3, 3).ToLower()
                 If ext = "csv" Then
                     frm = New ModeDialog()
                     frm.ShowDialog()
@@ -608,21 +609,24 @@ Partial Public Class frmGDS
                     End If
                 Else
                     ' Images keep the full chosen path, extension included, unlike the CSV branch.
-                    If ext.Equals("gif") Then
-                        waveDSO.ToImage().Save(path, System.Drawing.Imaging.ImageFormat.Gif)
-                    End If
-                    If ext.Equals("jpg") Then
-                        waveDSO.ToImage().Save(path, System.Drawing.Imaging.ImageFormat.Jpeg)
-                    End If
-                    If ext.Equals("bmp") Then
-                        waveDSO.ToImage().Save(path, System.Drawing.Imaging.ImageFormat.Bmp)
-                    End If
-                    If ext.Equals("tif") Then
-                        waveDSO.ToImage().Save(path, System.Drawing.Imaging.ImageFormat.Tiff)
-                    End If
-                    If ext.Equals("png") Then
-                        waveDSO.ToImage().Save(path, System.Drawing.Imaging.ImageFormat.Png)
-                    End If
+                    ' The graph's image is disposed once saved.
+                    Using img As Image = waveDSO.ToImage()
+                        If ext.Equals("gif") Then
+                            img.Save(path, System.Drawing.Imaging.ImageFormat.Gif)
+                        End If
+                        If ext.Equals("jpg") Then
+                            img.Save(path, System.Drawing.Imaging.ImageFormat.Jpeg)
+                        End If
+                        If ext.Equals("bmp") Then
+                            img.Save(path, System.Drawing.Imaging.ImageFormat.Bmp)
+                        End If
+                        If ext.Equals("tif") Then
+                            img.Save(path, System.Drawing.Imaging.ImageFormat.Tiff)
+                        End If
+                        If ext.Equals("png") Then
+                            img.Save(path, System.Drawing.Imaging.ImageFormat.Png)
+                        End If
+                    End Using
                 End If
             End If
         Catch ex As Exception
