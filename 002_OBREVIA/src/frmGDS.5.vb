@@ -57,8 +57,9 @@ Partial Public Class frmGDS
 		ScanDSO()
 	End Sub
 	Private Sub listDSO_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles listDSO.SelectedIndexChanged
-		' Ignores selection changes until a scan has found at least one instrument.
-		If g_iSelectDSO<=0 Then
+		' Ignores selection changes until a scan has found at least one instrument, and the
+		' selection a new scan clears (index -1, which has no iDSOPort entry).
+		If g_iSelectDSO<=0 Or listDSO.SelectedIndex < 0 Then
 			Return
 		End If
 
@@ -74,11 +75,11 @@ Partial Public Class frmGDS
 
 #Region "Read Image"
     ''' <summary>
-    ''' Runs until bRead or bWorking goes False. A missing bitmap or an exception closes the port
-    ''' and calls this method again as a nested restart.
+    ''' Runs until bRead or bWorking goes False. A missing bitmap closes and opens the port again
+    ''' and reading goes on, so it resumes when the scope answers again. An exception (a port that
+    ''' cannot be opened) closes the port, shows its message and ends the read as Stop does.
     ''' </summary>
     Private Sub ReadImg()
-        Dim bError As Boolean = False
         Dim ex As Exception
 
         Try
@@ -95,13 +96,13 @@ Partial Public Class frmGDS
                         barRec.Value = 0
                     End If
                     barRec.Value = barRec.Value + 1
-                    ' .Seconds is only the 0-59 seconds part of the elapsed time, not the total.
-                    lblRec.Text = Format(Now.Subtract(g_RecTime).Seconds, "0.0") & " Seconds"
+                    lblRec.Text = Format(Now.Subtract(g_RecTime).TotalSeconds, "0.0") & " Seconds"
                 End If
                 g_bmpDSO = g_DSO.ReadImg()
                 If g_bmpDSO Is Nothing Then
-                    bError = True
-                    Exit While
+                    g_DSO.Close()
+                    g_DSO.Open(g_iSelectDSO)
+                    Continue While
                 End If
 
                 bConnect = True
@@ -122,10 +123,10 @@ Partial Public Class frmGDS
                 End If
             End While
             g_DSO.Close()
-            If bError Then ReadImg()
         Catch ex
             g_DSO.Close()
-            ReadImg()
+            listMsg.Items.Add(ex.Message)
+            pbStopRead_Click(Nothing, Nothing)
         End Try
     End Sub
 	Private Sub pictureDSO_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pictureDSO.Paint
@@ -262,7 +263,8 @@ Partial Public Class frmGDS
             If g_iTrig = 2 Then Exit While ' Stop This Thread
             ' The trimmed reply is converted to Integer, so a non-numeric reply throws.
             iTrig = g_DSO.SendCmd(strCMD, True).Trim()
-            g_iTrig = iTrig
+            ' Only a g_iTrig still 0 takes the reply, so a stop set meanwhile is kept.
+            Threading.Interlocked.CompareExchange(g_iTrig, iTrig, 0)
             If g_iTrig = 1 Then
                 strData(0) = "1"
                 ' Writes "~tmp" in the current directory to signal that the trigger fired.
@@ -518,10 +520,10 @@ Partial Public Class frmGDS
             ' 20120921
             sStatus = sStatus + "Firmware," + g_DSO.firmware.Trim(vbLf) + vbNewLine
 
-            ' Keeps only the digits and colons of the local long time, so an AM/PM marker is
-            ' dropped.
-            iTmp = Now.ToLongTimeString.Length
-            sTmp = Now.ToLongTimeString
+            ' Keeps only the digits and colons of the time, taken on a 24-hour clock so that no
+            ' AM/PM marker is needed.
+            iTmp = Now.ToString("HH:mm:ss").Length
+            sTmp = Now.ToString("HH:mm:ss")
             sMsg = ""
             For i = 0 To iTmp - 1
                 If IsNumeric(sTmp(i)) Or sTmp(i) = ":" Then
@@ -566,8 +568,8 @@ Partial Public Class frmGDS
             sStatus = sStatus + "FIRMWARE," + g_DSO.firmware + vbNewLine
 
             sStatus = sStatus + "DATE," + Now.ToShortDateString + vbNewLine ' 20120819
-            iTmp = Now.ToLongTimeString.Length
-            sTmp = Now.ToLongTimeString
+            iTmp = Now.ToString("HH:mm:ss").Length
+            sTmp = Now.ToString("HH:mm:ss")
             sMsg = ""
             For i = 0 To iTmp - 1
                 If IsNumeric(sTmp(i)) Or sTmp(i) = ":" Then

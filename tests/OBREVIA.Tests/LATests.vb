@@ -90,6 +90,7 @@ Public Class LATests
     <Fact>
     Public Sub SaveWritesTheChannelsAndImportPlotsThemBack()
         Dim file As String = Path.Combine(Path.GetTempPath(), "la_" & Guid.NewGuid().ToString("N") & ".csv")
+        Dim dir As String = file.Replace(".csv", "")
         Try
             Using h As New FormHost("2ka")
                 Read(h)
@@ -100,11 +101,15 @@ Public Class LATests
                     plots.Add(PlotData(h, p))
                 Next
 
+                ' The save's worker thread leaves the form to its own thread.
+                Dim offThread As Boolean = False
+                h.Ui(Sub() AddHandler h.Form.EnabledChanged, Sub() offThread = offThread Or h.Form.InvokeRequired)
                 h.Ui(Sub() h.Form.lblProcess.Text = "")
                 h.ClickAsync(h.Form.pbSave)
                 h.AcceptFileDialog(file)
                 ' The form is enabled until the dialog's loop ends: wait for the last row count too.
                 FormHost.WaitFor(Function() h.Ui(Function() h.Form.Enabled And Not h.Form.pBarLoadLA.Visible And h.Form.lblProcess.Text = "10000"))
+                Assert.False(offThread)
                 Dim lines As String() = IO.File.ReadAllLines(file)
                 Assert.Equal("Format,2.0A", lines(0))
                 Assert.StartsWith("Source,CH1,Source,CH2,Source,CH3,Source,CH4,Source,D15,D14,", lines(3))
@@ -133,6 +138,14 @@ Public Class LATests
                 Assert.Equal(x.Minimum, h.Ui(Function() h.Form.XLA.Range.Minimum), 12)
                 Assert.Equal(x.Maximum, h.Ui(Function() h.Form.XLA.Range.Maximum), 12)
 
+                ' A save into a folder that cannot be written brings its message, and the form comes back.
+                Directory.CreateDirectory(dir)
+                Process.Start("chattr", "+i " & dir).WaitForExit()
+                h.ClickAsync(h.Form.pbSave)
+                h.AcceptFileDialog(Path.Combine(dir, "la.csv"))
+                CloseWorkerMessage()
+                FormHost.WaitFor(Function() h.Ui(Function() h.Form.Enabled And Not h.Form.pBarLoadLA.Visible))
+
                 ' A CSV that is no LA file brings no capture: its message, and Save stays off.
                 IO.File.WriteAllText(file, "Format,1.0B" & vbLf)
                 h.ClickAsync(h.Form.pbLAImport)
@@ -143,6 +156,10 @@ Public Class LATests
             End Using
         Finally
             IO.File.Delete(file)
+            If Directory.Exists(dir) Then
+                Process.Start("chattr", "-i " & dir).WaitForExit()
+                Directory.Delete(dir)
+            End If
         End Try
     End Sub
 
@@ -169,6 +186,37 @@ Public Class LATests
             End Using
         Finally
             IO.File.WriteAllBytes(LADat, saved)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Installed in a folder the user cannot write (immutable here, as the tests run as root),
+    ''' where LA.dat cannot be made, the program starts, plots the channels at the default
+    ''' positions and keeps a moved channel's position for the run.
+    ''' </summary>
+    <Fact>
+    Public Sub InAFolderItCannotWriteTheChannelsKeepTheirPositionsForTheRun()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "ro-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        Process.Start("chattr", "+i " & dir).WaitForExit()
+        Try
+            Using h As New FormHost("2ka", dir)
+                Read(h)
+                Assert.Equal(5 - 90, h.Ui(Function() h.Form.YLA.CustomDivisions(0).Value))
+                Assert.Equal(80 - 90, h.Ui(Function() h.Form.YLA.CustomDivisions(15).Value))
+                h.Ui(Sub() h.Form.cmLA.Items(3).PerformClick())
+                h.Ui(Sub()
+                         h.Form.tbLA.Value = 42
+                         GetType(TrackBar).GetMethod("OnScroll", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(h.Form.tbLA, {EventArgs.Empty})
+                     End Sub)
+                h.Click(h.Form.pbRead)
+                Assert.Equal(42, h.Ui(Function() h.Form.YLA.CustomDivisions(3).Value))
+                Assert.False(File.Exists(Path.Combine(dir, "LA.dat")))
+            End Using
+        Finally
+            Process.Start("chattr", "-i " & dir).WaitForExit()
+            Directory.Delete(dir)
+            FormHost.RunFromProgramFolder()
         End Try
     End Sub
 
