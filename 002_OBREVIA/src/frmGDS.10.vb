@@ -821,10 +821,10 @@ Partial Public Class frmGDS
             dlgSave.FileName = ""
             If dlgSave.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 FileName = dlgSave.FileName
-                ' The format comes from the last three characters of the name. Only the five
-                ' lowercase extensions in the filter are written, and any other ending saves
+                ' The format comes from the last three characters of the name, in any case. Only
+                ' the five extensions in the filter are written, and any other ending saves
                 ' nothing.
-                Ext = FileName.Substring(FileName.Length - 3, 3)
+                Ext = FileName.Substring(FileName.Length - 3, 3).ToLower()
                 If FileName.Length <> 0 Then
                     If Ext.Equals("gif") Then
                         g_bmpDSO.Save(FileName, System.Drawing.Imaging.ImageFormat.Gif)
