@@ -43,6 +43,10 @@ Namespace ScopeSim
         Public Property LongMemoryLength As Integer = 20000
         ''' <summary>Samples in a :DIG:MEM? record.</summary>
         Public Property LAMemoryLength As Integer = 10000
+        ''' <summary>While set, a block reply (waveform, screen, long memory, LA) stops after its length field.</summary>
+        Public Property Stall As Boolean
+        ''' <summary>How long the scope takes before it starts a reply.</summary>
+        Public Property ReplyDelayMs As Integer
 
         Private ReadOnly m_lock As New Object
         Private ReadOnly m_state As New Dictionary(Of String, String)(StringComparer.Ordinal)
@@ -164,7 +168,10 @@ Namespace ScopeSim
                     Dim line As String = NextLine()
                     While line IsNot Nothing AndAlso Not m_stopping
                         Dim reply As Byte() = Execute(line)
-                        If reply IsNot Nothing Then Send(reply, buf)
+                        If reply IsNot Nothing Then
+                            Thread.Sleep(ReplyDelayMs)
+                            Send(reply, buf)
+                        End If
                         line = NextLine()
                     End While
                 End While
@@ -270,6 +277,8 @@ Namespace ScopeSim
                 ' A query must still get its line, or the program waits for ever.
                 If line.EndsWith("?") Then reply = TextReply("0")
             End Try
+            Dim hash As Integer = If(reply Is Nothing, -1, Array.IndexOf(reply, CByte(35)))
+            If Stall AndAlso hash >= 0 Then Array.Resize(reply, hash + 2 + reply(hash + 1) - 48)
             If reply IsNot Nothing Then
                 If reply.Length <= 80 AndAlso Array.IndexOf(reply, CByte(35)) < 0 Then
                     Log("< " & Encoding.ASCII.GetString(reply).TrimEnd(ControlChars.Lf))

@@ -209,9 +209,8 @@ Namespace ScopeSim
         End Function
 
         Private Function LAHeader(n As Integer) As String
-            ' Another pair must come before Memory Length (the driver skips a name at index 0), and
-            ' the header ends with "Waveform Data;" so the driver keeps every real pair.
-            Return Fields("Format", "2.0A", "Memory Length", CStr(n), "Sampling Period", E(10 * TimeScale() / n),
+            ' The header ends with "Waveform Data;" so the driver keeps every real pair.
+            Return Fields("Memory Length", CStr(n), "Format", "2.0A", "Sampling Period", E(10 * TimeScale() / n),
                           "Horizontal Position", E(Delay()), "Display", "1111111111111111",
                           "Threshold0_3", "1.4", "Threshold4_7", "1.4", "Threshold8_11", "1.4", "Threshold12_15", "1.4",
                           "Trigger Level", "1.4", "Label", "LA", "Probe Ratio", "1", "Vertical Units", "V",
