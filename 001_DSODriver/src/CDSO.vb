@@ -1129,9 +1129,9 @@ Found:
     Public Function ReadStatusInfo(ByVal strName As String, ByVal sStatus As String) As String
         Dim iPos As Integer = sStatus.IndexOf(strName)
         Dim iStart, iEnd As Integer, sRead As String = ""
-        ' A name found at index 0 counts as missing, and a missing name returns "". The value runs
-        ' from the comma to the next LF, trimmed of spaces and commas.
-        If iPos > 0 Then
+        ' A missing name returns "". The value runs from the comma to the next LF, trimmed of
+        ' spaces and commas.
+        If iPos >= 0 Then
             iStart = sStatus.IndexOf(",", iPos)
             iEnd = sStatus.IndexOf(Chr(10), iStart)
             sRead = sStatus.Substring(iStart + 1, iEnd - iStart - 1)
@@ -1145,7 +1145,7 @@ Found:
         Dim bData(6000000) As Byte
         Dim btemp As Byte
         Dim iLen As Integer
-        Dim i, bytesRec, iCount As Integer
+        Dim i, bytesRec, iCount, iWait As Integer
         Dim iPos As Integer
         Dim sCmd, sStatus As String
         Dim sRead As String = ""
@@ -1192,9 +1192,9 @@ Found:
             iLen = iLen + 8
             sTemp = m_strReadString.Substring(iLen, bytesRec - iLen)
             Array.Copy(moRS232.InputStream, iLen, bData, 0, sTemp.Length)
-            ' Polls until all bytes are gathered; this loop has no other exit. Progress is
-            ' gathered over expected in percent, so 5000 of 20000 bytes reports 25, with "5" as
-            ' the channel text.
+            ' Polls until all bytes are gathered, or gives up with 0 after 6000 polls of at least
+            ' 1 ms each without a byte. Progress is gathered over expected in percent, so 5000 of
+            ' 20000 bytes reports 25, with "5" as the channel text.
             While iPos > sTemp.Length
                 bytesRec = moRS232.BytesToRead
                 If bytesRec > 0 Then
@@ -1202,6 +1202,12 @@ Found:
                     Array.Copy(moRS232.InputStream, 0, bData, sTemp.Length, bytesRec)
                     sTemp = sTemp + m_strReadString
                     RaiseEvent ReadDataEvent(sTemp.Length * 100 / iPos, "5")
+                    iWait = 0
+                End If
+                Threading.Thread.Sleep(1)
+                iWait = iWait + 1
+                If iWait > 6000 Then
+                    Return 0
                 End If
             End While
             Dim msRead As New MemoryStream(iPos)
@@ -1285,7 +1291,7 @@ Found:
             Dim br As New BinaryReader(msRead)
             For i = 0 To iPos / 2 - 1
                 btemp = br.ReadByte()
-                dData(i) = CInt(btemp) + br.ReadByte()
+                dData(i) = CInt(btemp) + 256 * br.ReadByte()
             Next
             dData(iPos / 2) = dData(iPos / 2 - 1)
         Catch ex As System.Exception
@@ -1752,7 +1758,7 @@ Found:
         ' 4000001-byte buffer; the block length must fit here.
         Dim bData((4 * 1000 * 1000)) As Byte
         Dim bRead(4000) As Byte
-        Dim iCount, i, j, bytesRec As Integer
+        Dim iCount, i, j, bytesRec, iWait As Integer
         Dim sRead As String
         Dim bFlag As Boolean
         Dim sTemp As String = ""
@@ -1801,7 +1807,8 @@ Found:
             iCount = 0
             ' Reads whatever is buffered. It ends on an exact byte count or on the first empty
             ' poll after data began; with the 100 ms sleep, a gap of that length ends the
-            ' transfer. Before the first byte arrives it polls without sleeping.
+            ' transfer. Before the first byte arrives it polls every 1 ms or more, and gives up
+            ' with 0 after 6000 polls.
             While True
                 iCount = moRS232.BytesToRead
                 If iCount > 0 Then
@@ -1819,6 +1826,11 @@ Found:
                 If i = m_iDataLen Then Exit While
                 If iCount = 0 And bFlag = True Then
                     Exit While
+                End If
+                If iCount = 0 Then
+                    System.Threading.Thread.Sleep(1)
+                    iWait = iWait + 1
+                    If iWait > 6000 Then Return 0
                 End If
             End While
             ' Bytes that never arrived stay 0 in the buffer and decode as 0-valued samples. The
@@ -1937,7 +1949,7 @@ Found:
         Dim pixelLen As Integer
         Dim pixel As Integer = 0
 
-        Dim Bib As Integer
+        Dim Bib, iWait As Integer
         Dim Count As Integer
 
         Dim sCmd As String
@@ -1978,12 +1990,17 @@ Found:
             ' ----------------------
             '		111 111 00 00
             While (Bib < bitmapLen)
-                ' Takes whatever is buffered, without waiting between polls, until the announced
-                ' length has arrived. Any extra bytes are kept.
+                ' Takes whatever is buffered until the announced length has arrived, or gives up
+                ' with Nothing after 6000 polls of at least 1 ms each without a byte. Any extra
+                ' bytes are kept.
                 Count = moRS232.BytesToRead
                 moRS232.Read(Count)
                 img200.Write(moRS232.InputStream, 0, Count)
                 Bib = Bib + Count
+                If Count > 0 Then iWait = 0
+                Threading.Thread.Sleep(1)
+                iWait = iWait + 1
+                If iWait > 6000 Then Return Nothing
             End While
             pixelLen = img200.Position / 4
             img200.Seek(0, SeekOrigin.Begin)
@@ -2044,7 +2061,7 @@ Found:
         Dim pixelLen As Integer
         Dim pixel As Integer = 0
 
-        Dim Bib As Integer
+        Dim Bib, iWait As Integer
         Dim Count As Integer
 
         Dim strTime1 As String
@@ -2092,6 +2109,11 @@ Found:
                 moRS232.Read(Count)
                 img200.Write(moRS232.InputStream, 0, Count)
                 Bib = Bib + Count
+                ' Gives up with Nothing after 6000 polls of at least 1 ms each without a byte.
+                If Count > 0 Then iWait = 0
+                Threading.Thread.Sleep(1)
+                iWait = iWait + 1
+                If iWait > 6000 Then Return Nothing
             End While
             strTime5 = Now.ToString
 
@@ -2179,6 +2201,7 @@ Found:
         Catch ex As System.Exception
             moRS232.ClearInputBuffer()
             Img1KInk = Nothing
+            Return Nothing
         End Try
         Img1KInk.Seek(118, SeekOrigin.Begin)
 
@@ -2381,7 +2404,7 @@ header_err:
     End Function
 
     'Read Image 
-    Public Function ReadImg() As Bitmap
+    Public Function ReadImg(Optional ByVal retry As Integer = 1) As Bitmap
         Dim bimg As Bitmap
         Select Case m_dsoType
             Case DSOType.DSO2K
@@ -2436,7 +2459,8 @@ header_err:
                     bimg = Read200Img()
             End Select
         Catch ex As System.Exception
-            ReadImg()
+            ' A failed capture is tried again retry times; then Nothing is returned.
+            If retry > 0 Then bimg = ReadImg(retry - 1)
         End Try
         Return bimg
     End Function

@@ -121,6 +121,38 @@ Public Class ImageTests
     End Sub
 
     ''' <summary>
+    ''' The driver as a program uses it: a screen whose transfer stalls after its header is given
+    ''' up, and the next read brings it; a DSO200 unplugged after it was identified makes each
+    ''' read throw, and the read is tried again once, not without end. Both give Nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub TheDriverGivesUpAStalledOrFailingScreenRead()
+        FormHost.RunFromProgramFolder()
+        Dim dso As New DSODriver.CDSO
+        Dim read As Func(Of Bitmap) = Function()
+                                          Dim t As Threading.Tasks.Task(Of Bitmap) = Threading.Tasks.Task.Run(Function() dso.ReadImg())
+                                          Assert.True(t.Wait(30000))
+                                          Return t.Result
+                                      End Function
+        Using sim As ScopeSim.Scope = FormHost.StartScope("3k")
+            dso.Open(3)
+            dso.DSOInfo(dso.ScanDSO(3))
+            sim.Stall = True
+            Assert.Null(read())
+            sim.Stall = False
+            Assert.Equal(New Size(800, 600), read().Size)
+            dso.Close()
+        End Using
+        dso = New DSODriver.CDSO
+        Using sim As ScopeSim.Scope = FormHost.StartScope("200")
+            dso.Open(3)
+            dso.DSOInfo(dso.ScanDSO(3))
+            dso.Close()
+        End Using
+        Assert.Null(read())
+    End Sub
+
+    ''' <summary>
     ''' The DSO200 shows Landscape and Portrait; each sets the rotation, and the next read picks the
     ''' picture of that rotation.
     ''' </summary>

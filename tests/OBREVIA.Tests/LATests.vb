@@ -78,6 +78,12 @@ Public Class LATests
             Assert.Contains(":DIG:LMEM?", h.Scope.Received)
             AssertChannelsFollowBits(h, h.Scope.LAWords(True))
 
+            ' A read whose transfer stalls after its header ends, without a capture.
+            h.Scope.Stall = True
+            Assert.True(Threading.Tasks.Task.Run(Sub() h.Click(h.Form.pbRead)).Wait(60000))
+            Assert.False(h.Ui(Function() h.Form.pbSave.Enabled Or h.Form.waveLA.Plots(0).Visible))
+            h.Scope.Stall = False
+
             ' A read with no scope answering brings no capture: its message, no plot and no Save.
             h.Scope.Stop()
             h.ClickAsync(h.Form.pbRead)

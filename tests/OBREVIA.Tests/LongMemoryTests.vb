@@ -77,7 +77,7 @@ Public Class LongMemoryTests
     ''' <summary>
     ''' 2KA: only the checked channel is read, between :STOP and :RUN; its bar moves while the
     ''' driver reads; it becomes the current channel (its Y axis shown), and a channel button
-    ''' selects another.
+    ''' selects another. A transfer that stalls after its header ends the read, and :RUN follows.
     ''' </summary>
     <Fact>
     Public Sub Read2KAReadsTheCheckedChannelAndSelectsIt()
@@ -93,6 +93,10 @@ Public Class LongMemoryTests
             Assert.True(h.Ui(Function() h.Form.waveLongMemory.XAxes(0).Visible))
             h.Click(h.Form.pbLMCH1)
             Assert.Equal(New Boolean() {True, False, False, False}, h.Ui(Function() h.Form.waveLongMemory.YAxes.Cast(Of YAxis).Select(Function(a) a.Visible).ToArray()))
+
+            h.Scope.Stall = True
+            Read(h)
+            Assert.Equal(":RUN", h.Scope.Received.Last())
         End Using
     End Sub
 
