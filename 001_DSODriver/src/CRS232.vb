@@ -99,8 +99,8 @@ Public Class CRS232
             Dim s As String
 
             s = Me.PortName
-            ' Only the final character of PortName is parsed, e.g. "COM3" gives 3.
-            s = s.Substring((s.Length - 1))
+            ' The digits after "COM" are parsed, e.g. "COM12" gives 12.
+            s = s.Substring(3)
 
             Port = CInt(s)
 
@@ -158,9 +158,9 @@ Public Class CRS232
                 i = i + 1
                 Threading.Thread.Sleep(1)
                 ' Gives up after iRead * 1000 sleeps of at least 1 ms each, e.g. 8 bytes wait 8 s
-                ' or more.
+                ' or more, with an empty buffer: nothing is read and the result is 0.
                 If i > (iRead * 1000) Then
-                    ReDim rxBuf(0)
+                    ReDim rxBuf(-1)
                     Exit Do
                 End If
             Loop

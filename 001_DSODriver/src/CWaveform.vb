@@ -174,18 +174,18 @@ Public Class CWaveform
 
         ' Header
         wr.Write("Memory Length," + length.ToString + vbNewLine)
-        wr.Write("Trigger Level," + triglevel)
+        wr.Write("Trigger Level," + triglevel + vbNewLine)
         ' channel should hold only the number, e.g. "1" writes "Source,CH1".
         wr.Write("Source,CH" + channel + vbNewLine)
         wr.Write("Vertical Units,V#" + vbNewLine)
         wr.Write("Vertical Scale," + verticalscale + vbNewLine)
         wr.Write("Vertical Position," + verticalposition + vbNewLine)
         wr.Write("Horizontal Unit,s#" + vbNewLine)
-        wr.Write("Horizontal Scale," + horizontalscale)
-        wr.Write("Horizontal Position," + horizontalposition)
+        wr.Write("Horizontal Scale," + horizontalscale + vbNewLine)
+        wr.Write("Horizontal Position," + horizontalposition + vbNewLine)
         wr.Write("Horizontal Mode," + horizontalmode + vbNewLine)
         wr.Write("Sampling Period," + resolution + vbNewLine)
-        wr.Write("Firmware," + firmwarever)
+        wr.Write("Firmware," + firmwarever + vbNewLine)
         wr.Write("Time," + gettimestamp + vbNewLine)
 
         wr.Write("Waveform Data " + vbNewLine)
@@ -201,7 +201,7 @@ Public Class CWaveform
 
         wr.Close()
 
-        Return iResult
+        Return True
 
 
     End Function

@@ -35,11 +35,11 @@ Public Module Program
             wf.resolution = dso.resolution
             wf.horizontalmode = dso.ParseCmdStatus(":TIM:SWE", dso.timebase.sweep)
             wf.gettimestamp = Now.ToString("HH:mm:ss")
-            ' CWaveform writes these four as the scope sends them, ending in their own line feed.
-            wf.triglevel = dso.SendCmd(":TRIG:LEV", True)
-            wf.horizontalscale = dso.SendCmd(":TIM:SCAL", True)
-            wf.horizontalposition = dso.SendCmd(":TIM:DEL", True)
-            wf.firmwarever = dso.firmware
+            ' Replies and the firmware field end in a line feed; CWaveform ends each line itself.
+            wf.triglevel = dso.SendCmd(":TRIG:LEV", True).Trim()
+            wf.horizontalscale = dso.SendCmd(":TIM:SCAL", True).Trim()
+            wf.horizontalposition = dso.SendCmd(":TIM:DEL", True).Trim()
+            wf.firmwarever = dso.firmware.Trim()
             wf.SaveToFile("ch1.csv")
             Console.WriteLine("CH1 trace: " & wf.length & " samples saved to ch1.csv")
 

@@ -153,7 +153,8 @@ Public Class CommandTests
 
     ''' <summary>
     ''' A COM client's named property: the first use identifies the scope and loads its command
-    ''' file; the set reaches the scope and the get reads it back through CTimeBase.
+    ''' file; the set reaches the scope and the get reads it back through CTimeBase, also when
+    ''' the scope answers only after the driver's wait for a byte has run out.
     ''' </summary>
     <Fact>
     Public Sub NamedPropertySetAndGetReachTheScope()
@@ -165,6 +166,8 @@ Public Class CommandTests
             FormHost.WaitFor(Function() sim.GetState(":TIM:SCAL") = "2.000E-03", 5)
             Assert.Equal("GDS1072B", dso.modelname)
             sim.SetState(":TIM:SCAL", "5.000E-03")
+            Assert.Equal("5.000E-03", dso.timebase.scale)
+            sim.ReplyDelayMs = 3000
             Assert.Equal("5.000E-03", dso.timebase.scale)
             dso.Close()
         End Using
@@ -199,7 +202,9 @@ Public Class CommandTests
         Dim csv As String() = File.ReadAllLines("ch1.csv")
         Assert.Equal({"Memory Length,4000", "Trigger Level,0.000E+00", "Source,CH1"}, csv.Take(3).ToArray())
         Assert.Contains("Horizontal Mode,Main", csv)
+        Assert.Contains("Firmware,V1.05", csv)
         Assert.Equal(14 + 4000, csv.Length)
+        Assert.True(New DSODriver.CWaveform().SaveToFile("ch1.csv"))
         Using bmp As New Bitmap("screen.bmp")
             Assert.Equal(New Size(320, 240), bmp.Size)
         End Using
