@@ -491,7 +491,8 @@ Public Class CDSO
         Catch ex As System.Exception
 
         Finally
-
+            If regDevice IsNot Nothing Then regDevice.Close()
+            If regPID IsNot Nothing Then regPID.Close()
         End Try
         Return bOK
     End Function
@@ -526,8 +527,9 @@ Public Class CDSO
                 If bFound Then
                     For Each sDevice In sDevices
                         If sDevice.Equals("Device Parameters", StringComparison.OrdinalIgnoreCase) Then
-                            regDevice = regDevice.OpenSubKey(sDevice)
-                            strName = regDevice.GetValue("PortName").ToString
+                            Using regParam As RegistryKey = regDevice.OpenSubKey(sDevice)
+                                strName = regParam.GetValue("PortName").ToString
+                            End Using
                             ' "COM12" gives 12. A name not in COMn form throws, and the ports
                             ' found so far are returned.
                             arrPort.Add(CInt(strName.Substring(3)))
@@ -537,12 +539,14 @@ Public Class CDSO
                     ' Reset so that the next PID must show its own Control subkey.
                     bFound = False
                 End If
+                regDevice.Close()
             Next
             Return arrPort
         Catch ex As System.Exception
 
         Finally
-
+            If regDevice IsNot Nothing Then regDevice.Close()
+            If regPID IsNot Nothing Then regPID.Close()
         End Try
         Return arrPort
     End Function
@@ -780,9 +784,12 @@ Public Class CDSO
             End If
             moRS232.PurgeBuffer()
             m_mutex.WaitOne()
-            moRS232.WriteLine(strCmd)
-            log(strCmd)
-            m_mutex.ReleaseMutex()
+            Try
+                moRS232.WriteLine(strCmd)
+                log(strCmd)
+            Finally
+                m_mutex.ReleaseMutex()
+            End Try
         Catch ex As System.Exception
 
         End Try
@@ -965,6 +972,7 @@ Public Class CDSO
             End Select
         Loop
         m_cmdList.Add(cmdKey.m_name, cmdKey)
+        xmlCmd.Close()
         xmlCmd = Nothing
     End Sub
     Public Function GetProperty(ByVal index As String) As String
@@ -1061,6 +1069,7 @@ Public Class CDSO
             End Select
         Loop
 Found:
+        m_xmlCmd.Close()
         If bFlag = False Then
             sRet = sRead
         End If

@@ -80,6 +80,7 @@ Public Class CWaveImage
         ' Blocks until the user closes the window. The result is True whenever no exception
         ' occurs.
         frm.ShowDialog()
+        frm.Dispose()
 
         Return True
     End Function
