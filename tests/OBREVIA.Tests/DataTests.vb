@@ -151,12 +151,7 @@ Public Class DataTests
             Assert.Equal(8, h.Ui(Function() h.Form.lsvStatus.Items.Count))
             h.Scope.ClearReceived()
             h.ClickAsync(h.Form.pbRead)
-            Dim box As Form = Nothing
-            FormHost.WaitFor(Function()
-                                 box = h.Ui(Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm"))
-                                 Return box IsNot Nothing
-                             End Function)
-            h.Ui(Sub() box.Close())
+            h.CloseMessageBox()
             Assert.Equal(8, h.Ui(Function() h.Form.lsvStatus.Items.Count))
             Assert.Empty(h.Scope.Received)
         End Using

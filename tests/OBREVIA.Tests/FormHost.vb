@@ -116,11 +116,7 @@ Public NotInheritable Class FormHost
     ''' Waits for the open or save file dialog, types path as its file name and accepts it.
     ''' </summary>
     Public Sub AcceptFileDialog(ByVal path As String)
-        Dim dlg As Form = Nothing
-        WaitFor(Function()
-                    dlg = Ui(Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogForm" AndAlso f.Visible))
-                    Return dlg IsNot Nothing
-                End Function)
+        Dim dlg As Form = FileDialog()
         Ui(Sub()
                Dim box As ComboBox = Nothing
                Dim find As Action(Of Control) = Sub(c)
@@ -134,6 +130,32 @@ Public NotInheritable Class FormHost
                CType(dlg.AcceptButton, Button).PerformClick()
            End Sub)
     End Sub
+
+    ''' <summary>Waits for the open or save file dialog and cancels it.</summary>
+    Public Sub CancelFileDialog()
+        Dim dlg As Form = FileDialog()
+        Ui(Sub() CType(dlg.CancelButton, Button).PerformClick())
+    End Sub
+
+    ''' <summary>Waits for a message box the form's thread shows and closes it.</summary>
+    Public Sub CloseMessageBox()
+        Dim box As Form = Nothing
+        WaitFor(Function()
+                    box = Ui(Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm"))
+                    Return box IsNot Nothing
+                End Function)
+        Ui(Sub() box.Close())
+    End Sub
+
+    ''' <summary>Waits for the open or save file dialog and returns it.</summary>
+    Private Function FileDialog() As Form
+        Dim dlg As Form = Nothing
+        WaitFor(Function()
+                    dlg = Ui(Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogForm" AndAlso f.Visible))
+                    Return dlg IsNot Nothing
+                End Function)
+        Return dlg
+    End Function
 
     Public Sub SelectTab(ByVal index As Integer)
         Ui(Sub() Form.tabDSO.SelectedIndex = index)

@@ -69,16 +69,6 @@ Public Class ImageTests
         h.Ui(Sub() XSetInputFocus(CType(X11.GetField("DisplayHandle", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing), IntPtr), h.Form.Handle, 2, IntPtr.Zero))
     End Sub
 
-    ''' <summary>Waits for the save file dialog and cancels it.</summary>
-    Private Shared Sub CancelFileDialog(ByVal h As FormHost)
-        Dim dlg As Form = Nothing
-        FormHost.WaitFor(Function()
-                             dlg = h.Ui(Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogForm" AndAlso f.Visible))
-                             Return dlg IsNot Nothing
-                         End Function)
-        h.Ui(Sub() CType(dlg.CancelButton, Button).PerformClick())
-    End Sub
-
     Private Shared Function TempFile(ByVal ext As String) As String
         Return Path.Combine(Path.GetTempPath(), "img-" & Guid.NewGuid().ToString("N") & "." & ext)
     End Function
@@ -301,7 +291,7 @@ Public Class ImageTests
                 Assert.True(h.Ui(Function() h.Form.pbRec.Enabled AndAlso Not h.Form.pbRecStop.Enabled))
                 h.Click(h.Form.pbRec)
                 h.ClickAsync(h.Form.pbRecStop)
-                CancelFileDialog(h)
+                h.CancelFileDialog()
                 FormHost.WaitFor(Function() h.Ui(Function() h.Form.pbRec.Enabled AndAlso Not h.Form.pbRecStop.Enabled), 5)
             Finally
                 IO.File.Delete(file)
@@ -375,17 +365,12 @@ Public Class ImageTests
                 readingGoesOn()
                 IO.File.WriteAllText(file, "kept")
                 h.ClickAsync(h.Form.pbSaveAsTxt)
-                CancelFileDialog(h)
+                h.CancelFileDialog()
                 readingGoesOn()
                 Assert.Equal("kept", IO.File.ReadAllText(file))
                 h.ClickAsync(h.Form.pbSaveAsTxt)
                 h.AcceptFileDialog("/proc/measurements.txt")
-                Dim box As Form = Nothing
-                FormHost.WaitFor(Function()
-                                     box = h.Ui(Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm"))
-                                     Return box IsNot Nothing
-                                 End Function)
-                h.Ui(Sub() box.Close())
+                h.CloseMessageBox()
                 readingGoesOn()
                 h.Click(h.Form.pbStopRead)
             Finally
