@@ -799,7 +799,7 @@ Public Class CDSO
     Private Function ReadString() As Integer
         ' Reads until LF and then closes the port; the next Write reopens it through Open, which
         ' purges again. On a timeout the count read so far is returned; other failures return 0.
-        Dim i As Integer
+        Dim i, iWait As Integer
         Try
             If moRS232.IsOpen = False Then
                 Open()
@@ -807,7 +807,13 @@ Public Class CDSO
             i = 0
             m_strReadString = ""
             Do
-                moRS232.Read(1)
+                ' Six reads in a row that bring nothing (about 6 s, or at once on a port whose
+                ' scope is gone) are the timeout.
+                If moRS232.Read(1) = 0 Then iWait = iWait + 1 Else iWait = 0
+                If iWait = 6 Then
+                    Close()
+                    Return i
+                End If
                 i = i + 1
                 m_strReadString = m_strReadString + moRS232.InputStreamString
             Loop Until moRS232.InputStreamString = Chr(10)
@@ -1978,7 +1984,8 @@ Found:
         Dim sChar As String
         Try
             Do
-                moRS232.Read(1)
+                ' A read that brings nothing (a scope gone or silent) gives up with Nothing.
+                If moRS232.Read(1) = 0 Then Return Nothing
                 sChar = moRS232.InputStreamString
                 If sChar = "#" Then Exit Do
             Loop
@@ -2088,7 +2095,8 @@ Found:
         strTime1 = Now.ToString
         Try
             Do
-                moRS232.Read(1)
+                ' A read that brings nothing (a scope gone or silent) gives up with Nothing.
+                If moRS232.Read(1) = 0 Then Return Nothing
                 sChar = moRS232.InputStreamString
                 If sChar = "#" Then Exit Do
             Loop
@@ -2186,7 +2194,8 @@ Found:
         SendCmd(sCmd, False)
         Try
             Do
-                moRS232.Read(7)
+                ' A read that brings nothing (a scope gone or silent) gives up with Nothing.
+                If moRS232.Read(7) = 0 Then Return Nothing
                 bCmd = moRS232.InputStreamString
                 ' Reads 7 bytes at a time until one of the two accepted block headers arrives.
                 If bCmd = "#537441" Or bCmd = "#537440" Then

@@ -203,7 +203,11 @@ Public Class CRS232
     End Function
 
     Public Sub ClearInputBuffer()
-        If IsOpen Then DiscardInBuffer()
+        ' A port whose device is gone (unplugged) has nothing left to discard.
+        Try
+            If IsOpen Then DiscardInBuffer()
+        Catch ex As IO.IOException
+        End Try
     End Sub
 
     Public Sub PurgeBuffer()

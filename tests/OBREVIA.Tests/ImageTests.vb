@@ -76,8 +76,8 @@ Public Class ImageTests
     ''' <summary>
     ''' A 1K scope is read again and again until Stop; the picture is the stand-in's screen (234
     ''' rows, the last one repeated below). Start and Stop go to the message list, which the tab
-    ''' keeps when the user leaves it and comes back. With the scope gone, Read ends with the
-    ''' port's message and Read is enabled again.
+    ''' keeps when the user leaves it and comes back. A scope unplugged while it is read ends the
+    ''' read with the port's message, and Read is enabled again.
     ''' </summary>
     <Fact>
     Public Sub ReadShows1KScreenAgainAndAgainUntilStop()
@@ -106,8 +106,10 @@ Public Class ImageTests
             h.SelectTab(1)
             Assert.Equal({"Started", "Stopped"}, Messages(h))
 
-            h.Scope.Stop()
             h.Click(h.Form.pbRead)
+            Dim m As Integer = Outputs(h)
+            FormHost.WaitFor(Function() Outputs(h) > m)
+            h.Scope.Stop()
             FormHost.WaitFor(Function() h.Ui(Function() h.Form.pbRead.Enabled))
             Dim msgs As String() = Messages(h)
             Assert.Equal({"Started", "Stopped", "Started"}, msgs.Take(3))
