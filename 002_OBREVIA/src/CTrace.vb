@@ -32,7 +32,7 @@ Public Class CTrace
     End Sub
 
     Public Sub New(ByVal lenData As Integer, ByVal lenScope As Integer, ByVal shift As Integer, ByVal pos As Integer, ByVal sStatus As String, ByVal dData() As Double)
-        Dim i, j, count As Integer
+        Dim i, j As Integer
         ReDim m_dData(2000000)
         ReDim m_dScopeData(2000000)
         ReDim m_dSource(2000000)
@@ -46,11 +46,10 @@ Public Class CTrace
         ' dData must hold at least lenData values.
         Array.Copy(dData, m_dSource, m_iSourceDataLen)
 
-        ' Records above 25000 samples are thinned to about 4000 for display, because GetData
+        ' Records above 25000 samples are thinned to 4000 for display, because GetData
         ' returns a fixed 25001-element array.
         If lenData > 25000 Then
             m_iDataLen = 4000
-            count = m_iSourceDataLen / m_iDataLen
 
             ' Sample j of the 4000 is source sample j * lenData / 4000, rounded up: every 25th of
             ' 100000, and of 30000 samples 0, 8, 15, 23, ...
@@ -129,7 +128,7 @@ Public Class CTrace
 
     Private Sub CreateTrace2(ByVal sRead As String, ByVal parent As Object, Optional ByVal source As Integer = 0)
         Dim startData, idxDelim, lenTraceHdr As Integer
-        Dim i, j, count As Integer
+        Dim i, j As Integer
         Dim idx As Boolean
 
         Dim vPos, scale As Double
@@ -207,7 +206,6 @@ Public Class CTrace
 
         If m_iSourceDataLen > 25000 Then
             m_iDataLen = 4000
-            count = m_iSourceDataLen / m_iDataLen
 
             j = 0
             For i = 0 To m_iSourceDataLen - 1 Step 1
