@@ -1,5 +1,5 @@
 ' Stand-in for the Bytescout screen capturing library, written for this project from the
-' program's calls (frmGDS.10.vb pbRec_Click / pbRecStop_Click, frmGDS.13.vb frmGDS_Move).
+' program's calls (frmGDS.CommandListAndImage.vb pbRec_Click / pbRecStop_Click, frmGDS.LongMemoryAndLA.vb frmGDS_Move).
 ' Only the members the program calls are here. Run grabs the capture rectangle from the screen
 ' a few times a second; Stop writes the frames to OutputFileName as a Motion JPEG stream (one
 ' JPEG image after another), a plain video format that common players read.

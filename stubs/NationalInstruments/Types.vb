@@ -21,7 +21,7 @@ Namespace NationalInstruments.UI
     End Enum
 
     ''' <summary>
-    ''' What a plain left-button drag does. frmGDS.13.vb assigns the numbers: 0 from pbCursor_Click,
+    ''' What a plain left-button drag does. frmGDS.LongMemoryAndLA.vb assigns the numbers: 0 from pbCursor_Click,
     ''' 1 from pbZoom_Click and 6 from pbPan_Click.
     ''' </summary>
     Public Enum GraphDefaultInteractionMode
@@ -143,7 +143,7 @@ Namespace NationalInstruments.UI
     End Class
 
     ''' <summary>
-    ''' Arguments of a numeric control's AfterChangeValue event (frmGDS.7.vb knobWave_AfterChangeValue).
+    ''' Arguments of a numeric control's AfterChangeValue event (frmGDS.MovePlot.vb knobWave_AfterChangeValue).
     ''' The stand-in has no numeric control, so nothing raises it.
     ''' </summary>
     Public Class AfterChangeNumericValueEventArgs
