@@ -84,9 +84,5 @@ Partial Public Class frmGDS
         MyBase.Dispose(disposing)
     End Sub
 
-#Region " Windows Form Designer generated code "
-
-#End Region
-
 
 End Class

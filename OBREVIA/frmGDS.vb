@@ -97,20 +97,6 @@ Partial Public Class frmGDS
     Public g_iSelectItem As Integer
 #End Region
 
-#Region "Scan function"
-
-
-#Region "Tabpage Form Structure in Display Tab"
-
-
-#End Region
-
-#Region "Tabpage Forms Structure in LA Tab"
-
-#End Region
-
-#End Region
-
     Friend WithEvents WaveformPlot7 As NationalInstruments.UI.WaveformPlot
     Friend WithEvents WaveformPlot8 As NationalInstruments.UI.WaveformPlot
     Friend WithEvents WaveformPlot9 As NationalInstruments.UI.WaveformPlot
@@ -191,17 +177,6 @@ Partial Public Class frmGDS
     Friend WithEvents pbScan As System.Windows.Forms.Button
     Friend WithEvents listDSO As System.Windows.Forms.ListBox
     Friend WithEvents pictureDSO As System.Windows.Forms.PictureBox
-#End Region
-
-#Region "Tabpage Forms Structure in Control Tab"
-
-#End Region
-
-#Region "Tabpage Forms Structure in Control Tab"
-
-#Region "Tabpage Forms Structure in Command Tab"
-#End Region
-
 #End Region
 
 #Region "Logic Analyze Variables Definition"
