@@ -10,7 +10,7 @@ Partial Public Class frmGDS
     Inherits Form
 
     Private Sub PutMsg(ByVal index As Integer)
-        Dim run As Boolean
+        Dim bAdd As Boolean
 
         If listMsg.Items.Count = 0 Then
             Exit Sub
@@ -20,16 +20,16 @@ Partial Public Class frmGDS
             ' msgList is not added again, so switching tabs back and forth does not pile up
             ' copies.
             Dim strMsg As String = index.ToString + listMsg.GetItemText(listMsg.Items.Item(i))
-            run = True
+            bAdd = True
             If msgList.Count > 0 Then
 
                 For j As Integer = 0 To msgList.Count - 1
                     If strMsg = msgList(j) Then
-                        run = False
+                        bAdd = False
                     End If
                 Next
             End If
-            If run Then
+            If bAdd Then
                 msgList.Add(strMsg)
             End If
         Next
@@ -55,9 +55,7 @@ Partial Public Class frmGDS
     End Sub
 
     Private Sub AddMsg(ByVal index As Integer)
-        Dim s As String
-        s = g_strMsg(index)
-        listMsg.Items.Add(s)
+        listMsg.Items.Add(g_strMsg(index))
     End Sub
 
     Private Sub InitialFVC()
@@ -700,44 +698,44 @@ Partial Public Class frmGDS
         End Try
     End Sub
     Private Sub GetDSOList()
-        Dim i As Integer
-        Dim portName() As String
-        Dim warningKey As RegistryKey
+        Dim iPort As Integer
+        Dim strValueNames() As String
+        Dim localMachineKey As RegistryKey
         Dim comPortsKey As RegistryKey
 
-        warningKey = Registry.LocalMachine
+        localMachineKey = Registry.LocalMachine
         Try
 
             ' If the key is absent, OpenSubKey returns Nothing and the next line throws. The empty
             ' Catch then ends the whole scan silently, and the Finally still selects any port
             ' found before.
-            comPortsKey = warningKey.OpenSubKey(My.Resources.COM_DIR)
-            portName = comPortsKey.GetValueNames()
-            Dim s As String
-            Dim s2 As String
-            Dim s3 As String
-            For Each s In portName
-                s2 = comPortsKey.GetValue(s).ToString
+            comPortsKey = localMachineKey.OpenSubKey(My.Resources.COM_DIR)
+            strValueNames = comPortsKey.GetValueNames()
+            Dim strValueName As String
+            Dim strPortName As String
+            Dim strID As String
+            For Each strValueName In strValueNames
+                strPortName = comPortsKey.GetValue(strValueName).ToString
                 ' The value is a name like "COM12". The text after its first three characters is
                 ' converted to an Integer, giving 12. A name whose remainder is not a number is
                 ' skipped, so the ports after it are still probed.
-                If Not IsNumeric(Mid(s2, 4)) Then Continue For
-                i = s2.Substring(3, s2.Length - 3)
-                g_DSO.Port = i
+                If Not IsNumeric(Mid(strPortName, 4)) Then Continue For
+                iPort = strPortName.Substring(3, strPortName.Length - 3)
+                g_DSO.Port = iPort
 
                 ' Port 1 is never probed.
-                If i <> 1 Then
-                    s3 = ""
+                If iPort <> 1 Then
+                    strID = ""
                     Try
                         g_DSO.Open()
                         ' Here the identity text comes from g_DSO.ScanDSO for the port number, not
                         ' from an "*IDN" command.
-                        s3 = g_DSO.ScanDSO(i)
+                        strID = g_DSO.ScanDSO(iPort)
                         g_DSO.Close()
-                        If s3 <> "" Then
+                        If strID <> "" Then
 
-                            listDSO.Items.Add(s3)
-                            iDSOPort(iPortCnt) = i
+                            listDSO.Items.Add(strID)
+                            iDSOPort(iPortCnt) = iPort
                             iPortCnt = iPortCnt + 1
                         End If
 
