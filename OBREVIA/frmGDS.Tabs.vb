@@ -59,7 +59,7 @@ Partial Public Class frmGDS
     End Sub
 
     Private Sub InitialFVC()
-        Dim i, j As Integer
+        Dim iTag, iSection As Integer
         ' The file name is relative, so it is looked up in the process's current directory.
         Dim xmlReader As New XmlTextReader("FWUI.xml")
         Dim oldstr As String
@@ -69,33 +69,33 @@ Partial Public Class frmGDS
         ' button collections, runs all the same.
         Try
             Do While xmlReader.Read()
-                ' i holds the last of Name, Caption or Show seen, and j whether the entry sits in
+                ' iTag holds the last of Name, Caption or Show seen, and iSection whether the entry sits in
                 ' a UI or MSG section. Each text node is read against both. Within an entry the
                 ' Name must come before its Caption or Show, because oldstr keeps only the latest
                 ' Name text.
                 Select Case xmlReader.NodeType
                     Case XmlNodeType.Element
                         If xmlReader.Name = "Name" Then
-                            i = 0
+                            iTag = 0
                         End If
                         If xmlReader.Name = "Caption" Then
-                            i = 1
+                            iTag = 1
                         End If
                         If xmlReader.Name = "Show" Then
-                            i = 2
+                            iTag = 2
                         End If
                         If xmlReader.Name = "UI" Then
-                            j = 0
+                            iSection = 0
                         End If
                         If xmlReader.Name = "MSG" Then
-                            j = 1
+                            iSection = 1
                         End If
                     Case XmlNodeType.Text
-                        If j = 0 Then
-                            If i = 0 Then
+                        If iSection = 0 Then
+                            If iTag = 0 Then
                                 oldstr = xmlReader.Value
                             End If
-                            If i = 1 Then
+                            If iTag = 1 Then
 
                                 If oldstr = "Print" Then
                                     ttFVC.SetToolTip(pbPrint, xmlReader.Value)
@@ -205,14 +205,14 @@ Partial Public Class frmGDS
                                     pbCopyImg.Visible = True
                                 End If
                             End If
-                        ElseIf j = 1 Then
+                        ElseIf iSection = 1 Then
                             ' In the MSG section the text under Show fills g_strMsg slots 0 to 7.
-                            ' "Stop" also exists in the UI section, and only j tells the two
+                            ' "Stop" also exists in the UI section, and only iSection tells the two
                             ' apart. Unknown names are ignored and leave their slot unchanged.
-                            If i = 0 Then
+                            If iTag = 0 Then
                                 oldstr = xmlReader.Value
                             End If
-                            If i = 2 Then
+                            If iTag = 2 Then
                                 If oldstr = "DSO Not Connect" Then
                                     g_strMsg(0) = xmlReader.Value
                                 ElseIf oldstr = "Start" Then
@@ -407,7 +407,6 @@ Partial Public Class frmGDS
                     pbScreen.Enabled = True
                     pbDelete.Enabled = False
 
-                    Dim strModel = g_DSO.modelname
                     If g_DSO.IsVPDislay Then
                         pbVirtualPanel.Visible = True
                     Else
