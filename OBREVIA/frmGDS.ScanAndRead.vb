@@ -1,8 +1,6 @@
 Partial Public Class frmGDS
     Inherits System.Windows.Forms.Form
 
-    Private d As System.Drawing.Point
-
 #Region "Scan DSO"
 	''' <summary>
 	''' Tries COM1 to COM20, opening and closing each port. iDSOPort is filled in step with the
@@ -24,7 +22,6 @@ Partial Public Class frmGDS
 						strDSO = g_DSO.ScanDSO(iPort)
 						g_DSO.Close()
 						If strDSO <> "" Then
-							strDSO = strDSO
 							listDSO.Items.Add(strDSO)
 							listDSO.Refresh()
 							iDSOPort(iPortCnt) = iPort
@@ -301,8 +298,7 @@ Partial Public Class frmGDS
         Dim bKA As Boolean
         Dim iBias As Integer
         Dim sDSOStatus, sCH, sCHCMD As String
-        Dim dData(25000), dRawData(2000000) As Double
-        Dim CHTmp(25000) As String
+        Dim dData(25000) As Double
         Dim trace As CTrace
 
         Try
@@ -691,22 +687,22 @@ Partial Public Class frmGDS
     ''' 0.002 gives "2m", 5E-5 gives "50u", and anything below 1E-7 (including zero and negatives)
     ''' gets "n".
     ''' </summary>
-    Private Function ShowSingle(ByVal s As Double) As String
+    Private Function ShowSingle(ByVal dValue As Double) As String
         Dim sResult As String
         Dim f As Single
 
-        If s > 1 Then
-            sResult = CInt(s).ToString
+        If dValue > 1 Then
+            sResult = CInt(dValue).ToString
         Else
-            If s >= 0.0001 Then
-                f = CSng(s * 1000)
+            If dValue >= 0.0001 Then
+                f = CSng(dValue * 1000)
                 sResult = f.ToString + "m"
             Else
-                If s >= 0.0000001 Then
-                    f = CSng(s * 1000000)
+                If dValue >= 0.0000001 Then
+                    f = CSng(dValue * 1000000)
                     sResult = f.ToString + "u"
                 Else
-                    f = CSng(s * 1000000000)
+                    f = CSng(dValue * 1000000000)
                     sResult = f.ToString + "n"
                 End If
             End If
@@ -732,13 +728,13 @@ Partial Public Class frmGDS
         dWidth = CDbl(g_TraceCollection(g_iSelectPlot + 1).ReadStatusInfo("Memory Length")) / 2
         If dWidth > 0 Then
             Dim sBase As String
-            Dim slide As Double
+            Dim dTimePerDiv As Double
             ' This must be numeric text by now, because ReadCHData has already put the real period
             ' in place of the SAMPLERATE marker.
             sBase = g_TraceCollection(g_iSelectPlot + 1).ReadStatusInfo("Sampling Period")
             dBase = CDbl(sBase)
-            slide = dWidth * dBase / 5
-            lsvStatus.Items(index).SubItems.Add(PutD(slide) + "S")
+            dTimePerDiv = dWidth * dBase / 5
+            lsvStatus.Items(index).SubItems.Add(PutD(dTimePerDiv) + "S")
         Else
             If cbSameAsScope.Checked = True Then
                 lsvStatus.Items(index).SubItems.Add(ShowSci(g_TraceCollection(index + 1).ReadStatusInfo("Horizontal Scale")) + "S")
