@@ -125,7 +125,6 @@ Partial Public Class frmGDS
 
     'use one column to write the info looply to other columns in sequence
     Private Function GWriteLAInfoString(ByVal strInfo As String, ByVal sw As StreamWriter) As String
-        Dim bSame As Boolean = True
         Dim iCnt As Integer
         Dim s1, s2, sTemp As String
         Dim sLine As String = ""
@@ -194,7 +193,6 @@ Partial Public Class frmGDS
         Return (sLine)
     End Function
     Private Function WriteLAData(ByVal index As Integer, ByVal time As Double, ByVal iCH As Integer, ByVal sDisplay As String) As String
-        Dim bSame As Boolean = True
         Dim sVScale As Double
         Dim i, j As Integer
         Dim sTime As String
@@ -245,25 +243,22 @@ Partial Public Class frmGDS
             If (path.Length) Then
                 ' False overwrites any existing file, and the text is written as ASCII.
                 Using sw As StreamWriter = New StreamWriter(path, False, System.Text.Encoding.ASCII)
-                    Dim wline As String
-                    wline = "Format,2.0A" + vbCrLf
-
-                    sw.Write(wline)
-                    wline = GWriteLAInfoString("Memory Length", sw)
-                    wline = GWriteLAInfoString("Trigger Level", sw)
-                    wline = GWriteLAInfoString("Source", sw)
-                    wline = GWriteLAInfoString("Label", sw)
-                    wline = GWriteLAInfoString("Probe Ratio", sw)
-                    wline = GWriteLAInfoString("Vertical Units", sw)
-                    wline = GWriteLAInfoString("Vertical Scale", sw)
-                    wline = GWriteLAInfoString("Vertical Position", sw)
-                    wline = GWriteLAInfoString("Horizontal Units", sw)
-                    wline = GWriteLAInfoString("Horizontal Scale", sw)
-                    wline = GWriteLAInfoString("Horizontal Position", sw)
-                    wline = GWriteLAInfoString("Horizontal Mode", sw)
-                    wline = GWriteLAInfoString("Sampling Period", sw)
-                    wline = GWriteLAInfoString("Firmware", sw)
-                    wline = GWriteLAInfoString("Time", sw)
+                    sw.Write("Format,2.0A" + vbCrLf)
+                    GWriteLAInfoString("Memory Length", sw)
+                    GWriteLAInfoString("Trigger Level", sw)
+                    GWriteLAInfoString("Source", sw)
+                    GWriteLAInfoString("Label", sw)
+                    GWriteLAInfoString("Probe Ratio", sw)
+                    GWriteLAInfoString("Vertical Units", sw)
+                    GWriteLAInfoString("Vertical Scale", sw)
+                    GWriteLAInfoString("Vertical Position", sw)
+                    GWriteLAInfoString("Horizontal Units", sw)
+                    GWriteLAInfoString("Horizontal Scale", sw)
+                    GWriteLAInfoString("Horizontal Position", sw)
+                    GWriteLAInfoString("Horizontal Mode", sw)
+                    GWriteLAInfoString("Sampling Period", sw)
+                    GWriteLAInfoString("Firmware", sw)
+                    GWriteLAInfoString("Time", sw)
                     'remark don't need label write as we use that from CH#
                     sw.Write("Mode,Detail,Mode,Detail,Mode,Detail,Mode,Detail,Mode,Detail" + vbCrLf)
                     sw.Write("Waveform Data,,Waveform Data,,Waveform Data,,Waveform Data,,Waveform Data" + vbCrLf)
@@ -283,13 +278,12 @@ Partial Public Class frmGDS
                     ' 1e-6 s with position 0 start at -501e-6 s.
                     x = (-1 * iNum / 2 - 1) * sPeriod + sTime   'center at scope #
                     Dim iDataSerialCnt As Integer
-                    If g_DSO.getDSOType = 13 Then
+                    If g_DSO.getDSOType = DSODriver.CDSO.DSOType.DSO2KA2H Then
                         iDataSerialCnt = 2
                     Else
                         iDataSerialCnt = 4
                     End If
                     Dim sDisplay As String = g_LATrace.ReadStatusInfo("Display")
-                    Dim iDsp As Integer = sDisplay.Length
                     For index = 0 To iNum - 1
                         dTime = (x + index * sPeriod)
                         sMultiData += WriteLAData(index, dTime, iDataSerialCnt, sDisplay)
@@ -322,8 +316,7 @@ Partial Public Class frmGDS
     End Function
     Private Sub SaveLA()
         Try
-            Dim fname, ext, path As String
-            Dim bDataSave As Boolean = False
+            Dim ext, path As String
 
             dlgSave.Filter = "CSV (*.csv)|*.csv"
             Dim dlg As DialogResult
@@ -576,10 +569,9 @@ Partial Public Class frmGDS
 
     Private Sub SaveWaveData()
         Dim frm As ModeDialog
-        Dim waveData(25000) As Double
         Try
             Dim i As Integer
-            Dim fname, ext, path As String
+            Dim ext, path As String
             dlgSave.Filter = "CSV (*.csv)|*.csv|GIF (*.gif)|*.gif|JPEG (*.jpg)|*.jpg|BMP (*.bmp)|*.bmp|TIFF (*.tif)|*.tif|PNG (*.png)|*.png"
             Dim dlg As DialogResult
             dlg = dlgSave.ShowDialog()
@@ -640,7 +632,7 @@ Partial Public Class frmGDS
         Dim frm As ModeDialog = New ModeDialog()
         Try
             Dim i As Integer
-            Dim fname, ext, path As String
+            Dim ext, path As String
             dlgSave.Filter = "CSV (*.csv)|*.csv"
             Dim dlg As DialogResult
             dlg = dlgSave.ShowDialog()
@@ -674,7 +666,6 @@ Partial Public Class frmGDS
     '' When user need to save waveform status, sometime time parameters are revised
     Private Function GetD(sRx As String) As Double
         Dim rs As Double
-        Dim sD As String
         Dim temp As Integer
         sRx = sRx.Trim()
         Try
@@ -734,7 +725,6 @@ Partial Public Class frmGDS
     End Function
 
     Private Function GetDsoValue(index As Integer, pos As Integer) As String
-        Dim rs As String
         Dim value As Double
         Dim pointValue As Double
         Dim sTemp As String
@@ -743,8 +733,7 @@ Partial Public Class frmGDS
         ' The point is converted with the row's scale value over 25. For example, "500mV" at pos
         ' 50 gives 1, written as "1".
         pointValue = pos * value / 25
-        rs = PutD(pointValue)
-        Return rs
+        Return PutD(pointValue)
     End Function
 
 End Class
