@@ -129,8 +129,8 @@ Partial Public Class frmGDS
         Dim s1, s2, sTemp As String
         Dim sLine As String = ""
         For iCnt = 1 To g_TraceCollection.Count
-            Dim temp As CTrace = g_TraceCollection.Item(iCnt)
-            s2 = temp.ReadStatusInfo(strInfo)
+            Dim trace As CTrace = g_TraceCollection.Item(iCnt)
+            s2 = trace.ReadStatusInfo(strInfo)
             If (iCnt <> 1) Then
                 sLine = sLine + ","
             End If
@@ -193,7 +193,7 @@ Partial Public Class frmGDS
         Return (sLine)
     End Function
     Private Function WriteLAData(ByVal index As Integer, ByVal time As Double, ByVal iCH As Integer, ByVal sDisplay As String) As String
-        Dim sVScale As Double
+        Dim dVScale As Double
         Dim i, j As Integer
         Dim sTime As String
         Dim s1, s2, s3 As String
@@ -204,11 +204,11 @@ Partial Public Class frmGDS
         s2 = ""
 
         For i = 1 To g_TraceCollection.Count
-            Dim temp As CTrace = g_TraceCollection.Item(i)
-            sVScale = temp.ReadStatusInfo("Vertical Scale")
+            Dim trace As CTrace = g_TraceCollection.Item(i)
+            dVScale = trace.ReadStatusInfo("Vertical Scale")
             ' The raw sample is scaled by the vertical scale over 25. For example, a raw value of
             ' 50 at scale 0.5 becomes 1.
-            dData = g_TraceCollection.Item(i).m_dSource(index) * (sVScale / 25)
+            dData = g_TraceCollection.Item(i).m_dSource(index) * (dVScale / 25)
             s1 = dData.ToString
             If i <> 1 Then
                 s2 = s2 & ","
@@ -263,20 +263,20 @@ Partial Public Class frmGDS
                     sw.Write("Mode,Detail,Mode,Detail,Mode,Detail,Mode,Detail,Mode,Detail" + vbCrLf)
                     sw.Write("Waveform Data,,Waveform Data,,Waveform Data,,Waveform Data,,Waveform Data" + vbCrLf)
 
-                    Dim x As Double
+                    Dim dStartTime As Double
                     Dim dTime As Double
                     Dim index As Integer
-                    Dim sPeriod As Double
-                    Dim sTime As Double
+                    Dim dPeriod As Double
+                    Dim dHPos As Double
                     Dim iNum As Integer = CInt(g_LATrace.ReadStatusInfo("Memory Length"))
-                    sPeriod = CDbl(g_LATrace.ReadStatusInfo("Sampling Period"))
-                    sTime = CDbl(g_LATrace.ReadStatusInfo("Horizontal Position"))
+                    dPeriod = CDbl(g_LATrace.ReadStatusInfo("Sampling Period"))
+                    dHPos = CDbl(g_LATrace.ReadStatusInfo("Horizontal Position"))
                     Dim sMultiData As String = ""
                     Dim iTempCnt As Integer = 0
                     ' The first sample sits one period before the left half of the record, so the
                     ' capture is centred on the horizontal position. For example, 1000 points at
                     ' 1e-6 s with position 0 start at -501e-6 s.
-                    x = (-1 * iNum / 2 - 1) * sPeriod + sTime   'center at scope #
+                    dStartTime = (-1 * iNum / 2 - 1) * dPeriod + dHPos   'center at scope #
                     Dim iDataSerialCnt As Integer
                     If g_DSO.getDSOType = DSODriver.CDSO.DSOType.DSO2KA2H Then
                         iDataSerialCnt = 2
@@ -285,7 +285,7 @@ Partial Public Class frmGDS
                     End If
                     Dim sDisplay As String = g_LATrace.ReadStatusInfo("Display")
                     For index = 0 To iNum - 1
-                        dTime = (x + index * sPeriod)
+                        dTime = (dStartTime + index * dPeriod)
                         sMultiData += WriteLAData(index, dTime, iDataSerialCnt, sDisplay)
                         iTempCnt = iTempCnt + 1
                         ' Rows are buffered and written every 1000 samples, and progress is raised
@@ -666,27 +666,27 @@ Partial Public Class frmGDS
     '' When user need to save waveform status, sometime time parameters are revised
     Private Function GetD(sRx As String) As Double
         Dim rs As Double
-        Dim temp As Integer
+        Dim iLen As Integer
         sRx = sRx.Trim()
         Try
-            temp = sRx.Length
+            iLen = sRx.Length
             If sRx.Length = 0 Then
                 Return 0
             End If
             ' The last character is taken as a unit letter and dropped, and a preceding m, u or n
             ' scales the number. For example, "2.5ms" gives 0.0025 and "1s" gives 1. A
             ' one-character string fails here and returns 0.
-            If sRx(temp - 2) = "m" Then
-                rs = sRx.Remove(temp - 2, 2)
+            If sRx(iLen - 2) = "m" Then
+                rs = sRx.Remove(iLen - 2, 2)
                 rs = rs / 1000
-            ElseIf sRx(temp - 2) = "u" Then
-                rs = sRx.Remove(temp - 2, 2)
+            ElseIf sRx(iLen - 2) = "u" Then
+                rs = sRx.Remove(iLen - 2, 2)
                 rs = rs / 1000000
-            ElseIf sRx(temp - 2) = "n" Then
-                rs = sRx.Remove(temp - 2, 2)
+            ElseIf sRx(iLen - 2) = "n" Then
+                rs = sRx.Remove(iLen - 2, 2)
                 rs = rs / 1000000000
             Else
-                rs = sRx.Remove(temp - 1, 1)
+                rs = sRx.Remove(iLen - 1, 1)
             End If
         Catch ex As Exception
             rs = 0
@@ -696,24 +696,24 @@ Partial Public Class frmGDS
 
     Private Function PutD(dVal As Double) As String
         Dim rs As String
-        Dim dtemp As Double
+        Dim dAbs As Double
         If dVal > 0 Then
-            dtemp = dVal
+            dAbs = dVal
         Else
-            dtemp = -1 * dVal
+            dAbs = -1 * dVal
         End If
         Try
             ' The value is scaled by the magnitude of dVal, and the sign is kept. For example,
             ' 0.0025 gives "2.5m" and -3e-6 gives "-3u". Zero gives "0", and magnitudes of 1 or
             ' more, or below 1e-9, are written unscaled.
             Select Case True
-                Case dtemp = 0
+                Case dAbs = 0
                     rs = "0"
-                Case dtemp >= 0.001 And dtemp < 1
+                Case dAbs >= 0.001 And dAbs < 1
                     rs = (dVal * 1000).ToString + "m"
-                Case dtemp >= 0.000001 And dtemp < 0.001
+                Case dAbs >= 0.000001 And dAbs < 0.001
                     rs = (dVal * 1000000).ToString + "u"
-                Case dtemp >= 0.000000001 And dtemp < 0.000001
+                Case dAbs >= 0.000000001 And dAbs < 0.000001
                     rs = (dVal * 1000000000).ToString + "n"
                 Case Else
                     rs = dVal.ToString
