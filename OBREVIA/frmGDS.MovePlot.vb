@@ -23,7 +23,7 @@ Partial Public Class frmGDS
         Dim cnt As Integer
         Dim start As Integer
         Dim width As Integer
-        Dim bGreaterThan95 As Boolean = False
+        Dim bInRange As Boolean = False
         Dim pos As Integer = g_TraceCollection(index + 1).Pos
 
         Me.lblWavePos.Text = pos.ToString
@@ -62,8 +62,8 @@ Partial Public Class frmGDS
 
             ' Only offsets strictly between -98 and 98 get their own marker. At ±98 or beyond, the
             ' trace is shown by a shared edge marker.
-            If offs > -98 And offs < 98 Then bGreaterThan95 = True
-            If bGreaterThan95 Then
+            If offs > -98 And offs < 98 Then bInRange = True
+            If bInRange Then
                 If bRefresh Then
 
                     Me.trackPlot.Visible = True
@@ -125,7 +125,7 @@ Partial Public Class frmGDS
                     End If
                 Next
             End If
-            Dim pos As Integer = MovePlotByStep(g_iSelectPlot, -5, True)
+            MovePlotByStep(g_iSelectPlot, -5, True)
         Catch ex As Exception
 
         End Try
@@ -147,7 +147,7 @@ Partial Public Class frmGDS
                     End If
                 Next
             End If
-            Dim pos As Integer = MovePlotByStep(g_iSelectPlot, 5, True)
+            MovePlotByStep(g_iSelectPlot, 5, True)
 
         Catch ex As Exception
 
@@ -157,8 +157,8 @@ Partial Public Class frmGDS
     Private Sub knobWave_AfterChangeValue(ByVal sender As Object, ByVal e As NationalInstruments.UI.AfterChangeNumericValueEventArgs)
         If g_bKnobWave Then
             ' Moves by the knob's change. CInt rounds half to even, so 2.5 becomes 2.
-            Dim j As Integer = CInt(e.NewValue - e.OldValue)
-            MovePlotByStep(g_iSelectPlot, j, True)
+            Dim iStep As Integer = CInt(e.NewValue - e.OldValue)
+            MovePlotByStep(g_iSelectPlot, iStep, True)
         End If
     End Sub
 
@@ -371,13 +371,13 @@ Partial Public Class frmGDS
 
         sender.Checked = Not sender.Checked
 
-        Dim bCount As Integer = 0
+        Dim iChecked As Integer = 0
         For i As Integer = 0 To cm.Parent.MenuItems.Count - 1
             If cm.Parent.MenuItems(i).Checked Then
-                bCount = bCount + 1
+                iChecked = iChecked + 1
             End If
         Next
-        If bCount > 1 Then
+        If iChecked > 1 Then
             Me.trackPlot.BackColor = Color.Blue
         Else
             Me.trackPlot.BackColor = Color.White
