@@ -22,7 +22,6 @@ Partial Public Class frmGDS
         Dim i As Integer
         Dim cnt As Integer
         Dim start As Integer
-        Dim width As Integer
         Dim bInRange As Boolean = False
         Dim pos As Integer = g_TraceCollection(index + 1).Pos
 
@@ -170,7 +169,6 @@ Partial Public Class frmGDS
         Dim i As Integer
         Dim len As Integer
         Dim start As Integer
-        Dim width As Integer
         Dim y_data(25000) As Double
         Dim pos As Integer = g_TraceCollection(index + 1).GetSourcePos
         If g_TraceCollection(index + 1).Pos <> pos Then
@@ -218,7 +216,6 @@ Partial Public Class frmGDS
     Private Sub trackPlot_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles trackPlot.Scroll
 
         Dim v, diff As Integer
-        Dim tpos As Integer
 
         Try
             ' Bar travel since the selected trace's last position. Pos 10 dragged to 25 gives 15,
@@ -264,15 +261,13 @@ Partial Public Class frmGDS
     ''' Writes the time per division for trace index into status column 2.
     ''' </summary>
     Private Sub UpdateTimeBase(ByVal index As Integer, ByVal iDataLen As Integer)
-        Dim str4 As Double
-        Dim str5 As Double
-        Dim dataBase As Integer = g_TraceCollection(index + 1).DataLen
-        Dim scopeBase As Integer = g_TraceCollection(index + 1).ScopeDataLen
+        Dim dTimePerDiv As Double
+        Dim iScopeLen As Integer = g_TraceCollection(index + 1).ScopeDataLen
         If cbSameAsScope.Checked Then
 
             ' This is Single division, so a ScopeDataLen of 0 gives Infinity or NaN, not an
             ' exception.
-            Dim rateSampledDataToRawData As Single = CSng(iDataLen) / scopeBase
+            Dim rateSampledDataToRawData As Single = CSng(iDataLen) / iScopeLen
             Dim iScopeTimebase As Single = g_TraceCollection(index + 1).ReadStatusInfo("Horizontal Scale")
             ' Scales the scope's horizontal scale by drawn over raw length: 5000 of 10000 points
             ' at 0.002 S gives 0.001 S.
@@ -280,17 +275,17 @@ Partial Public Class frmGDS
             lsvStatus.Items(index).SubItems(2).Text = ShowSingle(iScopeTimebase) + "S"
 
         Else
-            Dim iscopeTimebase As Double = g_TraceCollection(index + 1).ReadStatusInfo("Sampling Period")
+            Dim dPeriod As Double = g_TraceCollection(index + 1).ReadStatusInfo("Sampling Period")
             ' Record duration over 10: 25000 samples at 4E-9 S gives 1E-5 S.
-            str5 = iDataLen * iscopeTimebase / CDbl((10))
-            lsvStatus.Items(index).SubItems(2).Text = PutD(CDbl(str5)) + "S"
+            dTimePerDiv = iDataLen * dPeriod / 10
+            lsvStatus.Items(index).SubItems(2).Text = PutD(dTimePerDiv) + "S"
         End If
 
     End Sub
 
     Private Sub RedrawAllPlot()
         Dim y_data(25000) As Double
-        Dim i, cnt, start, width, pos As Integer
+        Dim i, cnt, start, pos As Integer
         For i = 0 To g_TraceCollection.Count - 1
             ' With cbPosition checked, each trace's Pos is reset to its source position,
             ' discarding manual moves.
