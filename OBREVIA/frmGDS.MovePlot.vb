@@ -69,28 +69,28 @@ Partial Public Class frmGDS
                     Me.trackPlot.Value = offs
 
                 End If
-                CType(Me.waveDSO.YAxes(0).CustomDivisions(index + 1), NationalInstruments.UI.ScaleCustomDivision).Value = offs
-                CType(waveDSO.YAxes(0).CustomDivisions(index + 1), NationalInstruments.UI.ScaleCustomDivision).LabelVisible = True
+                Me.waveDSO.YAxes(0).CustomDivisions(index + 1).Value = offs
+                waveDSO.YAxes(0).CustomDivisions(index + 1).LabelVisible = True
 
-                CType(waveDSO.YAxes(0).CustomDivisions(index + 1), NationalInstruments.UI.ScaleCustomDivision).LabelForeColor = waveDSO.Plots(index).LineColor
+                waveDSO.YAxes(0).CustomDivisions(index + 1).LabelForeColor = waveDSO.Plots(index).LineColor
                 ' Divisions 12 and 13 are the shared edge markers; each is hidden once no other
                 ' trace is left past its edge.
-                If Not Enumerable.Range(1, g_TraceCollection.Count).Any(Function(k) k <> index + 1 AndAlso g_TraceCollection(k).Pos <= -98) Then CType(waveDSO.YAxes(0).CustomDivisions(12), NationalInstruments.UI.ScaleCustomDivision).LabelVisible = False
-                If Not Enumerable.Range(1, g_TraceCollection.Count).Any(Function(k) k <> index + 1 AndAlso g_TraceCollection(k).Pos >= 98) Then CType(waveDSO.YAxes(0).CustomDivisions(13), NationalInstruments.UI.ScaleCustomDivision).LabelVisible = False
+                If Not Enumerable.Range(1, g_TraceCollection.Count).Any(Function(k) k <> index + 1 AndAlso g_TraceCollection(k).Pos <= -98) Then waveDSO.YAxes(0).CustomDivisions(12).LabelVisible = False
+                If Not Enumerable.Range(1, g_TraceCollection.Count).Any(Function(k) k <> index + 1 AndAlso g_TraceCollection(k).Pos >= 98) Then waveDSO.YAxes(0).CustomDivisions(13).LabelVisible = False
             Else
                 Me.trackPlot.Visible = False
                 If offs >= 98 Then
                     ' Division 13 sits at the top edge and 12 at the bottom. Each takes the color
                     ' of the last trace sent there.
-                    CType(waveDSO.YAxes(0).CustomDivisions(13), NationalInstruments.UI.ScaleCustomDivision).Value = 98
-                    CType(waveDSO.YAxes(0).CustomDivisions(13), NationalInstruments.UI.ScaleCustomDivision).LabelForeColor = waveDSO.Plots(index).LineColor
-                    CType(waveDSO.YAxes(0).CustomDivisions(13), NationalInstruments.UI.ScaleCustomDivision).LabelVisible = True
+                    waveDSO.YAxes(0).CustomDivisions(13).Value = 98
+                    waveDSO.YAxes(0).CustomDivisions(13).LabelForeColor = waveDSO.Plots(index).LineColor
+                    waveDSO.YAxes(0).CustomDivisions(13).LabelVisible = True
                 Else
-                    CType(waveDSO.YAxes(0).CustomDivisions(12), NationalInstruments.UI.ScaleCustomDivision).Value = -98
-                    CType(waveDSO.YAxes(0).CustomDivisions(12), NationalInstruments.UI.ScaleCustomDivision).LabelForeColor = waveDSO.Plots(index).LineColor
-                    CType(waveDSO.YAxes(0).CustomDivisions(12), NationalInstruments.UI.ScaleCustomDivision).LabelVisible = True
+                    waveDSO.YAxes(0).CustomDivisions(12).Value = -98
+                    waveDSO.YAxes(0).CustomDivisions(12).LabelForeColor = waveDSO.Plots(index).LineColor
+                    waveDSO.YAxes(0).CustomDivisions(12).LabelVisible = True
                 End If
-                CType(waveDSO.YAxes(0).CustomDivisions(index + 1), NationalInstruments.UI.ScaleCustomDivision).LabelVisible = False
+                waveDSO.YAxes(0).CustomDivisions(index + 1).LabelVisible = False
 
 
             End If
@@ -199,7 +199,7 @@ Partial Public Class frmGDS
                 y_data(i) = y_data(i) + trackPlot.Value + diff
             Next
             y_data(start + len) = y_data(start + len - 1)
-            CType(waveDSO.YAxes(0).CustomDivisions(index + 1), NationalInstruments.UI.ScaleCustomDivision).Value = trackPlot.Value + diff
+            waveDSO.YAxes(0).CustomDivisions(index + 1).Value = trackPlot.Value + diff
             waveDSO.Plots(index).PlotY(y_data, start, y_data.Length - start, 0, 1)
             g_TraceCollection(index + 1).VShift = trackPlot.Value - start + diff
             Me.lsvStatus.Items(index).SubItems(3).Text = GetDsoValue(index, trackPlot.Value + diff) + "V"
@@ -226,8 +226,8 @@ Partial Public Class frmGDS
 
                 For i As Integer = 0 To cmCH.MenuItems.Count - 1
                     If i <> g_iSelectPlot Then
-                        v = CInt(CType(waveDSO.YAxes(0).CustomDivisions(i + 1), NationalInstruments.UI.ScaleCustomDivision).Value - _
-                        CType(waveDSO.YAxes(0).CustomDivisions(g_iSelectPlot + 1), NationalInstruments.UI.ScaleCustomDivision).Value)
+                        v = CInt(waveDSO.YAxes(0).CustomDivisions(i + 1).Value - _
+                        waveDSO.YAxes(0).CustomDivisions(g_iSelectPlot + 1).Value)
 
                         If Me.cmCH.MenuItems(i).Checked Then
                             MovePlotByStep(i, diff, False)
@@ -330,18 +330,18 @@ Partial Public Class frmGDS
                 j = g_TraceCollection(i).Pos
             End If
             If j < 98 And j > -98 Then
-                CType(Me.waveDSO.YAxes(0).CustomDivisions(i), NationalInstruments.UI.ScaleCustomDivision).Value = j
-                CType(Me.waveDSO.YAxes(0).CustomDivisions(i), NationalInstruments.UI.ScaleCustomDivision).LabelForeColor() = Me.waveDSO.Plots(i - 1).LineColor
-                CType(Me.waveDSO.YAxes(0).CustomDivisions(i), NationalInstruments.UI.ScaleCustomDivision).LabelVisible = True
+                Me.waveDSO.YAxes(0).CustomDivisions(i).Value = j
+                Me.waveDSO.YAxes(0).CustomDivisions(i).LabelForeColor() = Me.waveDSO.Plots(i - 1).LineColor
+                Me.waveDSO.YAxes(0).CustomDivisions(i).LabelVisible = True
             Else
-                CType(Me.waveDSO.YAxes(0).CustomDivisions(i), NationalInstruments.UI.ScaleCustomDivision).LabelVisible = False
+                Me.waveDSO.YAxes(0).CustomDivisions(i).LabelVisible = False
                 If j >= 98 Then
-                    CType(Me.waveDSO.YAxes(0).CustomDivisions(13), NationalInstruments.UI.ScaleCustomDivision).LabelForeColor() = Me.waveDSO.Plots(i - 1).LineColor
-                    CType(Me.waveDSO.YAxes(0).CustomDivisions(13), NationalInstruments.UI.ScaleCustomDivision).LabelVisible = True
+                    Me.waveDSO.YAxes(0).CustomDivisions(13).LabelForeColor() = Me.waveDSO.Plots(i - 1).LineColor
+                    Me.waveDSO.YAxes(0).CustomDivisions(13).LabelVisible = True
                 End If
                 If j <= -98 Then
-                    CType(Me.waveDSO.YAxes(0).CustomDivisions(12), NationalInstruments.UI.ScaleCustomDivision).LabelForeColor() = Me.waveDSO.Plots(i - 1).LineColor
-                    CType(Me.waveDSO.YAxes(0).CustomDivisions(12), NationalInstruments.UI.ScaleCustomDivision).LabelVisible = True
+                    Me.waveDSO.YAxes(0).CustomDivisions(12).LabelForeColor() = Me.waveDSO.Plots(i - 1).LineColor
+                    Me.waveDSO.YAxes(0).CustomDivisions(12).LabelVisible = True
                 End If
             End If
         Next
