@@ -40,8 +40,3 @@ Public Enum UnitType
     g_Sec
     g_Vol
 End Enum
-
-''' <summary>
-''' Raised while the LA file is written: progress in percent and the rows written so far.
-''' </summary>
-Public Delegate Sub LoadLAEventEventHandler(ByVal progress As Double, ByVal rows As Integer)

@@ -3,7 +3,10 @@ Partial Class frmGDS
 #Region "Windows Form Designer generated code "
     Public WithEvents g_DSO As DSODriver.CDSO
 
-    Public Event LoadLAEvent As LoadLAEventEventHandler
+    ''' <summary>
+    ''' Raised while the LA file is written: progress in percent and the rows written so far.
+    ''' </summary>
+    Public Event LoadLAEvent(ByVal progress As Double, ByVal rows As Integer)
 
     Friend WithEvents pbWaveUp As System.Windows.Forms.Button
     Friend WithEvents pbWaveDown As System.Windows.Forms.Button
