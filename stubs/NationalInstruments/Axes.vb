@@ -297,7 +297,7 @@ Namespace NationalInstruments.UI
 
     ''' <summary>
     ''' A mark at one value of an axis: a tick and a label (Text, or the value itself when Text is
-    ''' empty) beside the axis. The program casts an axis' CustomDivisions items to this type.
+    ''' empty) beside the axis; the base of AxisCustomDivision.
     ''' </summary>
     Public Class ScaleCustomDivision
         Friend Axis As Axis
