@@ -1,5 +1,5 @@
 ''' <summary>
-''' The work of each tab, in the tab order that tabfmDSO_SelectedIndexChanged maps.
+''' The work of each tab, in the tab order that tabDSO_SelectedIndexChanged maps.
 ''' </summary>
 Public Enum WorkItem
     g_Connect = 0

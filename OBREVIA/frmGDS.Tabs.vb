@@ -348,7 +348,7 @@ Partial Public Class frmGDS
         lsv.Columns.Add("Trigger Delay", 115, HorizontalAlignment.Center)
     End Sub
     ' English: Handles tabs selection change
-    Private Sub tabfmDSO_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles tabDSO.SelectedIndexChanged
+    Private Sub tabDSO_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles tabDSO.SelectedIndexChanged
         ' An image read that is still running is stopped before the tab changes.
         If g_iWorkItem = WorkItem.g_ReadImg Then
             pbStopRead_Click(Nothing, Nothing)
