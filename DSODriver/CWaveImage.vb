@@ -71,7 +71,7 @@ Public Class CWaveImage
         Dim frm As Form = New Form()
         Dim pic As PictureBox = New PictureBox()
 
-        pic.Image = CType(m_bmp, Image)
+        pic.Image = m_bmp
         ' AutoSize on both the box and the form sizes the window to the image.
         pic.SizeMode = PictureBoxSizeMode.AutoSize
         frm.Controls.Add(pic)
