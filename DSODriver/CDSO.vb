@@ -1391,7 +1391,7 @@ Found:
             End While
 
             iData = sRead.Length
-            iPos = CInt(sRead.Length - iLen - 1)
+            iPos = sRead.Length - iLen - 1
             ' This is also negative when exactly iLen bytes arrived (iLen - iLen - 1 = -1), and
             ' the padding loop is then empty. When the data is short, each missing byte repeats
             ' the byte two places earlier, so the last 16-bit sample is repeated.
@@ -1491,7 +1491,7 @@ Found:
             End While
 
             iData = sRead.Length
-            iPos = CInt(sRead.Length - iLen - 1)
+            iPos = sRead.Length - iLen - 1
             If iPos < 0 Then
                 For i = iData To iLen - 1
                     bData(i) = bData(i - 2)
