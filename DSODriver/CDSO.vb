@@ -1086,7 +1086,7 @@ Found:
         Dim iStart, iEnd As Integer
         Dim dScale As Double
         Dim dPosition As Double
-        Dim iPos, i As Integer
+        Dim iPos As Integer
         Dim sCmd As String
         Dim sRead As String
         Try
@@ -1128,8 +1128,7 @@ Found:
             m_iDataPos = iPos
             Return iPos
         Catch ex As System.Exception
-            i = -1000
-            Return i
+            Return -1000
         End Try
     End Function
     Public Function ReadResolution() As Single
@@ -1318,9 +1317,7 @@ Found:
     End Function
 
     Public Function Read1KData(ByVal sCH As String, ByRef dData() As Double) As Integer
-        Dim iLen As Integer
-        iLen = Read2KData(sCH, dData)
-        Return iLen
+        Return Read2KData(sCH, dData)
     End Function
     Public Function Read3KData(ByVal sCH As String, ByRef dData() As Double) As Integer
         Dim btemp As Byte
