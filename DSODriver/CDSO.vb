@@ -207,23 +207,23 @@ Public Class CDSO
         If sLog.Length = 0 Then Exit Sub
         If sLog.Length > 256 Then Exit Sub
         Dim ascii, i As Integer
-        Dim s1, s2, s3 As String
+        Dim sChar, sLine, sText As String
         ' Only the part before "Waveform Data" is logged.
         If sLog.Contains("Waveform Data;") Then
-            s3 = sLog.Substring(0, sLog.IndexOf("Waveform Data"))
+            sText = sLog.Substring(0, sLog.IndexOf("Waveform Data"))
         Else
-            s3 = sLog
+            sText = sLog
         End If
         ' One file per day beside the executable, appended in ASCII.
         Dim sw As New StreamWriter(Application.StartupPath & "\Freewave-" & Format(Now, "yyyyMMdd") & ".log", True, System.Text.Encoding.ASCII)
-        Dim stemp As String = ""
+        Dim sPrintable As String = ""
         ' Single characters from byte-by-byte reads are gathered into one timestamped line. That
         ' line is written when the next longer entry arrives.
         If sLog.Length = 1 Then
             If m_logString.Length = 0 Then
-                m_logString = Format(Now(), "yyyy/MM/dd HH:mm:ss") + "---" + s3
+                m_logString = Format(Now(), "yyyy/MM/dd HH:mm:ss") + "---" + sText
             Else
-                m_logString = m_logString + s3
+                m_logString = m_logString + sText
             End If
         Else
             If m_logString.Length > 0 Then
@@ -233,17 +233,17 @@ Public Class CDSO
                 End If
                 m_logString = ""
             End If
-            For i = 0 To s3.Length - 1
-                s1 = s3.Substring(i, 1)
-                ascii = Asc(s1)
+            For i = 0 To sText.Length - 1
+                sChar = sText.Substring(i, 1)
+                ascii = Asc(sChar)
                 ' Keeps printable ASCII 32 to 127 only, so CR and LF vanish from the line.
                 If ascii < 128 And ascii > 31 Then
-                    stemp = stemp & s1
+                    sPrintable = sPrintable & sChar
                 End If
             Next
-            If stemp.Length > 0 Then
-                s2 = Format(Now(), "yyyy/MM/dd hh:mm:ss") & "---" & stemp
-                sw.WriteLine(s2)
+            If sPrintable.Length > 0 Then
+                sLine = Format(Now(), "yyyy/MM/dd hh:mm:ss") & "---" & sPrintable
+                sw.WriteLine(sLine)
             End If
         End If
         sw.Close()
