@@ -1031,7 +1031,7 @@ Public Class CDSO
         ' Status text. Otherwise the reply comes back unchanged.
         m_xmlCmd = New XmlTextReader(m_sCmdFile)
         m_xmlCmd.XmlResolver = Nothing
-        Dim bFlag As Boolean = False
+        Dim bCmdFound As Boolean = False
         Dim sRet As String = sRead
         Do While m_xmlCmd.Read
             Select Case m_xmlCmd.NodeType
@@ -1042,13 +1042,13 @@ Public Class CDSO
                                 ' Steps onto the text node so that Value holds the command string.
                                 m_xmlCmd.Read()
                                 If m_xmlCmd.Value() = sCmd Then
-                                    bFlag = True
+                                    bCmdFound = True
                                 Else
-                                    bFlag = False
+                                    bCmdFound = False
                                 End If
                             End If
                         Case 4
-                            If bFlag Then
+                            If bCmdFound Then
                                 If m_xmlCmd.Name = "Status" Then
                                     If m_xmlCmd.GetAttribute("value") = sRead Then
                                         m_xmlCmd.Read()
@@ -1076,7 +1076,7 @@ Public Class CDSO
         Loop
 Found:
         m_xmlCmd.Close()
-        If bFlag = False Then
+        If bCmdFound = False Then
             sRet = sRead
         End If
         Return sRet
@@ -1748,7 +1748,7 @@ Found:
         End Select
     End Function
     Public Function CheckLongDataStatus(ByVal sCH As String, Optional ByVal retry As Integer = 10) As Boolean
-        Dim bFlag As Boolean = False
+        Dim bReady As Boolean = False
         Dim iCount As Integer
         Dim sCmd As String = ":ACQ" & sCH & ":STAT"
         Dim sRet As String
@@ -1760,11 +1760,11 @@ Found:
             ' 10 tries the wait is about ten seconds at most; a reply of 1 means ready.
             System.Threading.Thread.Sleep(1000)
             If IsNumeric(sRet) AndAlso CInt(sRet) = 1 Then
-                bFlag = True
+                bReady = True
                 Exit While
             End If
         End While
-        Return bFlag
+        Return bReady
     End Function
     Public Function ReadLongData(ByVal sCH As String, ByRef dData() As Double, Optional ByRef sDSOStatus As String = "") As Integer
         ' 4000001-byte buffer; the block length must fit here.
@@ -1772,7 +1772,7 @@ Found:
         Dim bRead(4000) As Byte
         Dim iCount, i, j, bytesRec, iWait As Integer
         Dim sRead As String
-        Dim bFlag As Boolean
+        Dim bDataBegun As Boolean
         Dim sTemp As String = ""
         Try
             Dim strHead As String
@@ -1815,7 +1815,7 @@ Found:
                 m_iDataLen = bytesRec
             End If
             i = 0
-            bFlag = False
+            bDataBegun = False
             iCount = 0
             ' Reads whatever is buffered. It ends on an exact byte count or on the first empty
             ' poll after data began; with the 100 ms sleep, a gap of that length ends the
@@ -1824,7 +1824,7 @@ Found:
             While True
                 iCount = moRS232.BytesToRead
                 If iCount > 0 Then
-                    bFlag = True
+                    bDataBegun = True
                     moRS232.Read(iCount)
                     bRead = moRS232.InputStream
                     For j = 0 To iCount - 1
@@ -1836,7 +1836,7 @@ Found:
                     System.Threading.Thread.Sleep(100)
                 End If
                 If i = m_iDataLen Then Exit While
-                If iCount = 0 And bFlag = True Then
+                If iCount = 0 And bDataBegun = True Then
                     Exit While
                 End If
                 If iCount = 0 Then
