@@ -1771,17 +1771,17 @@ Found:
         Dim bData((4 * 1000 * 1000)) As Byte
         Dim bRead(4000) As Byte
         Dim iCount, i, j, bytesRec, iWait As Integer
-        Dim sRead As String
+        Dim sCmd As String
         Dim bDataBegun As Boolean
         Dim sTemp As String = ""
         Try
             Dim strHead As String
-            sRead = ""
+            sCmd = ""
             Dim iData As Integer
-            sRead = ":ACQ" & sCH & ":LMEM?"
+            sCmd = ":ACQ" & sCH & ":LMEM?"
             ' Sent as a non-query so SendCmd does not consume a reply line; the '?' is already in
             ' the text.
-            SendCmd(sRead, False)
+            SendCmd(sCmd, False)
             bytesRec = moRS232.BytesToRead
             ' Everything before '#' is handed back through sDSOStatus, appended to whatever it
             ' already held.
