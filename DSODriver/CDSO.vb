@@ -918,8 +918,8 @@ Public Class CDSO
         ' keyed by its name; the pending command is stored when the next attributed element
         ' appears, and the last one after the loop.
         Dim i As Integer = 0
-        Dim iLevel, iDepth As Integer
-        Dim CK As Integer = 0
+        Dim iLevel, iValue As Integer
+        Dim iPending As Integer = 0
         Dim cmdKey As CCommand = Nothing
         Dim xmlCmd As XmlTextReader = Me.getXmlCmd() 'Get XMLFILE path
         Do While xmlCmd.Read
@@ -927,18 +927,18 @@ Public Class CDSO
                 Case XmlNodeType.Element 'The node is an element
                     If xmlCmd.AttributeCount > 0 Then 'Root
                         If xmlCmd.Name = "Status" Then 'Status Value
-                            If CK = 1 Then
-                                iDepth = xmlCmd.GetAttribute("value")
+                            If iPending = 1 Then
+                                iValue = xmlCmd.GetAttribute("value")
                                 ' Each Status child adds its text to the command's value set.
                                 ' ReadElementString moves the reader past the element.
                                 cmdKey.m_valueset.Add(xmlCmd.ReadElementString())
                             End If
                         Else
                             iLevel = xmlCmd.GetAttribute("level")
-                            If CK = 1 Then
+                            If iPending = 1 Then
                                 m_cmdList.Add(cmdKey.m_name, cmdKey)
                                 cmdKey = Nothing
-                                CK = 0
+                                iPending = 0
                             End If
                             Select Case xmlCmd.Depth
                                 Case 1
@@ -950,12 +950,12 @@ Public Class CDSO
                                     If m_cmdList.Contains(xmlCmd.Name) = False Then
                                         cmdKey = New CCommand(Me)
                                         cmdKey.m_name = xmlCmd.Name
-                                        CK = 1
+                                        iPending = 1
                                     End If
                             End Select
                         End If
                     Else ' Get Child Value
-                        If CK = 1 Then
+                        If iPending = 1 Then
                             If xmlCmd.Name = "Command" Then
                                 cmdKey.m_cmd = xmlCmd.ReadElementString()
                             End If
