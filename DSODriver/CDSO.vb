@@ -727,19 +727,19 @@ Public Class CDSO
         Return True
     End Function
     Private Function Check1KA(sModel As String) As Boolean
-        Dim aMode As New ArrayList
-        aMode.Clear()
-        aMode.Add("FI 33062")
-        aMode.Add("FI 33102")
-        aMode.Add("FI 33152")
-        aMode.Add("DCS-7506")
-        aMode.Add("DCS-7515")
-        aMode.Add("DCS-7510")
+        Dim aModel As New ArrayList
+        aModel.Clear()
+        aModel.Add("FI 33062")
+        aModel.Add("FI 33102")
+        aModel.Add("FI 33152")
+        aModel.Add("DCS-7506")
+        aModel.Add("DCS-7515")
+        aModel.Add("DCS-7510")
 
-        aMode.Add("MO-2062")
-        aMode.Add("MO-2102")
-        aMode.Add("MO-2152")
-        If sModel.EndsWith("A") Or aMode.Contains(sModel) Then Return True
+        aModel.Add("MO-2062")
+        aModel.Add("MO-2102")
+        aModel.Add("MO-2152")
+        If sModel.EndsWith("A") Or aModel.Contains(sModel) Then Return True
         Return False
     End Function
     Public Sub Open()
