@@ -1572,19 +1572,19 @@ Found:
         Return sDisp
     End Function
     Public Function Read2KData(ByVal sCH As String, ByRef dData() As Double) As Integer
-        Dim limem As Integer
+        Dim iByte As Integer
         Dim bData(1000) As Byte
         Dim bRead(50000) As Byte
         Dim i As Integer
         Dim iLen1 As Integer, iRltLen As Integer, iLen As Integer
-        Dim sCmd, sRead, strHeader As String
+        Dim sCmd, sRead, strTiming As String
         Dim iCount As Integer
         Dim iReadLen, iTimeMs As Integer
         Dim Res As Single
         Dim iPos As Integer
         Try
             iTimeMs = Now.Millisecond
-            strHeader = "開始:"
+            strTiming = "開始:"
             sCmd = ""
             sCmd = sCmd & ":ACQ" & sCH & ":MEM?" & Chr(13)
             Threading.Thread.Sleep(1000)
@@ -1593,7 +1593,7 @@ Found:
             While iCount < 0
                 iCount = iCount + 1000
             End While
-            strHeader = strHeader & iCount.ToString
+            strTiming = strTiming & iCount.ToString
             ' Discards everything before the block's '#'.
             ReadString(1)
             While m_strReadString <> "#"
@@ -1622,7 +1622,7 @@ Found:
             While iCount < 0
                 iCount = iCount + 1000
             End While
-            strHeader = strHeader & "," & iCount.ToString
+            strTiming = strTiming & "," & iCount.ToString
             ' The 8 bytes read just above are counted in the block length.
             m_iDataLen = iLen - 8
             ' Data is read in 1000-byte blocks of 500 samples each, so 4000 data bytes give 4
@@ -1646,14 +1646,14 @@ Found:
             While iCount < 0
                 iCount = iCount + 1000
             End While
-            strHeader = strHeader & "," & iCount.ToString
+            strTiming = strTiming & "," & iCount.ToString
             For i = 0 To iReadLen * 500 - 1
-                limem = i * 2
+                iByte = i * 2
                 ' Same big-endian signed decoding: FF FE gives -2.
-                If bRead(limem) < 128 Then
-                    m_dData(i) = (bRead(limem) * 256 + bRead(limem + 1))
+                If bRead(iByte) < 128 Then
+                    m_dData(i) = (bRead(iByte) * 256 + bRead(iByte + 1))
                 Else
-                    m_dData(i) = ((bRead(limem) * 256 + bRead(limem + 1)) - 65536)
+                    m_dData(i) = ((bRead(iByte) * 256 + bRead(iByte + 1)) - 65536)
                 End If
             Next
             ' The extra element repeats the last sample; m_dData holds 2000002 elements.
@@ -1662,7 +1662,7 @@ Found:
             While iCount < 0
                 iCount = iCount + 1000
             End While
-            strHeader = strHeader & "," & iCount.ToString
+            strTiming = strTiming & "," & iCount.ToString
 
             Res = ReadResolution()
             '2K shift data intp*10*2
