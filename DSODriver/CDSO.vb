@@ -173,7 +173,7 @@ Public Class CDSO
         With Me.moRS232
             .BaudRate = 9600        'Baud rate
             .DataBit = 8            'Data bit
-            .StopBit = 1            'Stop bit
+            .StopBit = CRS232.DataStopBit.StopBit_1            'Stop bit
             .Parity = IO.Ports.Parity.None   'Parity
             .Timeout = 1000            'Read Record Timeout
             .ReadBufferSize = 49152
