@@ -284,11 +284,6 @@ Partial Public Class frmGDS
 
     End Sub
 
-#Region "READ DSO CMD"
-
-
-#End Region
-
 #Region "Send CMD"
     ''' <summary>
     ''' Runs the script list on the UI thread. The Sleep calls block the form, which is why

@@ -7,24 +7,6 @@ Imports NationalInstruments.UI 'DLL NI for WaveForm
 Partial Public Class frmGDS
     Inherits System.Windows.Forms.Form
 
-#Region "PartialDesignerPanel"
-
-#Region "RecordTrigger"
-
-#End Region
-
-#Region "_connectCheck"
-
-#End Region
-
-#Region "CH2ControlPanel"
-#End Region
-
-#End Region
-
-#Region "PartialSharedClass"
-
-
 #Region "MeasurementTrace"
 
     Private Sub pbSaveAsTxt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pbSaveAsTxt.Click
@@ -712,7 +694,5 @@ Partial Public Class frmGDS
         End If
         Return sVP
     End Function
-
-#End Region
 
 End Class

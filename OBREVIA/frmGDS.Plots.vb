@@ -1,10 +1,6 @@
 Partial Public Class frmGDS
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-
-#End Region
-
     Private Sub pbLoadData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbLoadData.Click
 
         Dim dData(2000000) As Double
