@@ -210,7 +210,7 @@ Partial Public Class frmGDS
 
 #End Region
 
-#Region "Write2DSO"
+#Region "TraceMenu"
 
 
     Private Sub CM2MenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -279,7 +279,7 @@ Partial Public Class frmGDS
 #End Region
 
 
-#Region "ConvertVirtualPanel"
+#Region "DataOptions"
 
     Private Sub pageData_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pageData.Click
 
