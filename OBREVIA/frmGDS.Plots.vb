@@ -163,31 +163,31 @@ Partial Public Class frmGDS
 
             iXrange = g_PlotXRange(index)
 
-            ' With a range value of 1, the plot and its window are left unchanged and the zoom
-            ' button is disabled.
-            If iXrange = 1 Then
+            ' At X_500, the plot and its window are left unchanged and the zoom button is
+            ' disabled.
+            If iXrange = XRange.X_500 Then
                 pbRoomIn.Enabled = False
                 Exit Sub
             Else
 
                 Select Case iXrange
-                    Case 10
+                    Case XRange.X_25000
                         g_PlotXRange(index) = XRange.X_12500
-                    Case 9
+                    Case XRange.X_12500
                         g_PlotXRange(index) = XRange.X_10000
-                    Case 8
+                    Case XRange.X_10000
                         g_PlotXRange(index) = XRange.X_5000
-                    Case 6
+                    Case XRange.X_5000
                         g_PlotXRange(index) = XRange.X_2500
-                    Case 5
+                    Case XRange.X_4000
                         g_PlotXRange(index) = XRange.X_2500
-                    Case 4
+                    Case XRange.X_2500
                         g_PlotXRange(index) = XRange.X_1000
-                    Case 3
+                    Case XRange.X_1250
                         g_PlotXRange(index) = XRange.X_500
-                    Case 2
+                    Case XRange.X_1000
                         g_PlotXRange(index) = XRange.X_500
-                    Case 1
+                    Case XRange.X_500
                         pbRoomIn.Enabled = False
                 End Select
 
