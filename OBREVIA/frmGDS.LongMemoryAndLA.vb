@@ -25,9 +25,9 @@ Partial Public Class frmGDS
         Dim strSignalLMInfo, sCH, strCmd As String
         sCH = ""
         bTrackingCursor = False
-        ' DSO types 13 and 15 and the DSO200 are handled as two-channel models; every other type
+        ' DSO2KA2H, FW2KA2H and the DSO200 are handled as two-channel models; every other type
         ' as four-channel.
-        If g_DSO.getDSOType = 13 Or g_DSO.getDSOType = 15 Or g_DSO.getDSOType = DSOType.DSO200 Then
+        If g_DSO.getDSOType = DSOType.DSO2KA2H Or g_DSO.getDSOType = DSOType.FW2KA2H Or g_DSO.getDSOType = DSOType.DSO200 Then
             iLength = 2
         Else
             iLength = 4
