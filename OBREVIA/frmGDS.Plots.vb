@@ -22,7 +22,7 @@ Partial Public Class frmGDS
             dlgOpen.ShowDialog()
             strFileName = dlgOpen.FileName
 
-            If strFileName.Length <> (0) Then
+            If strFileName.Length <> 0 Then
 
                 TrcTemp = New CTrace(strFileName, Me, 0)
                 g_TraceCollection.Add(TrcTemp)
@@ -149,7 +149,7 @@ Partial Public Class frmGDS
 
     Private Sub ZoomInPlot(ByVal index As Integer)
 
-        Dim dData2(25000) As Double
+        Dim dPlotData(25000) As Double
 
         Dim i As Integer
 
@@ -208,14 +208,14 @@ Partial Public Class frmGDS
 
                 g_dData = g_TraceCollection.Item(index + 1).GetData(CTrace.TraceMode.g_General)
 
-                ' The loop is inclusive, so it copies g_dPlotLen + 1 points. dData2 holds 25001,
+                ' The loop is inclusive, so it copies g_dPlotLen + 1 points. dPlotData holds 25001,
                 ' so the window must not exceed 25000. Adding Pos shifts the trace to its vertical
                 ' position.
                 For i = 0 To g_dPlotLen
-                    dData2(i) = g_dData(i + g_dXPlotPos) + g_TraceCollection.Item(index + 1).Pos
+                    dPlotData(i) = g_dData(i + g_dXPlotPos) + g_TraceCollection.Item(index + 1).Pos
                 Next
 
-                waveDSO.Plots(index).PlotY(dData2)
+                waveDSO.Plots(index).PlotY(dPlotData)
                 UpdateTimeBase(index, g_dPlotLen)   'Update timebase, range and pre-trig
 
                 lblLeft.Text = g_dXPlotPos.ToString
@@ -280,7 +280,7 @@ Partial Public Class frmGDS
 
         Dim dData(25000) As Double
 
-        Dim iDataLen(25000) As Double
+        Dim dPlotData(25000) As Double
 
         Dim i As Integer 'only temp variable assign
 
@@ -294,16 +294,16 @@ Partial Public Class frmGDS
 
                 ' The loop is inclusive, so it draws iLen + 1 points into a 25001-element buffer.
                 For i = 0 To iLen  'Collect len. of data
-                    iDataLen(i) = dData(i + iPos) + g_TraceCollection.Item(index + 1).Pos
+                    dPlotData(i) = dData(i + iPos) + g_TraceCollection.Item(index + 1).Pos
                 Next
 
                 ' When the window ends exactly at DataLen, the final point would be one past the
                 ' data, so it repeats the point before it.
                 If (iLen + iPos) = g_TraceCollection.Item(index + 1).DataLen Then
-                    iDataLen(iLen) = iDataLen(iLen - 1)
+                    dPlotData(iLen) = dPlotData(iLen - 1)
                 End If
 
-                waveDSO.Plots(index).PlotY(iDataLen)
+                waveDSO.Plots(index).PlotY(dPlotData)
 
                 lblRight.Text = (iPos + iLen).ToString
                 lblLeft.Text = iPos.ToString
@@ -335,29 +335,29 @@ Partial Public Class frmGDS
 
     Private Sub MovePlotH(ByVal index As Integer, ByVal dir As Direction)
 
-        Dim iLength As Double 'only temp variable assign
-        Dim iPlotLen As Double
-        Dim iPos As Double
+        Dim dLength As Double 'only temp variable assign
+        Dim dPlotLen As Double
+        Dim dPos As Double
         Dim dIncrement As Double
 
-        iLength = g_TraceCollection.Item(index + 1).DataLen
-        iPlotLen = g_TraceCollection.Item(index + 1).Right() - g_TraceCollection.Item(index + 1).Left()
+        dLength = g_TraceCollection.Item(index + 1).DataLen
+        dPlotLen = g_TraceCollection.Item(index + 1).Right() - g_TraceCollection.Item(index + 1).Left()
 
         ' Each pan step is a tenth of the window. For example, with a width of 2500 and Left 1000,
         ' a right pan moves Left to 1250. Left stops at 0 and at DataLen minus the width.
-        dIncrement = iPlotLen / 10
+        dIncrement = dPlotLen / 10
 
         If dir = Direction.g_Left Then
-            iPos = g_TraceCollection.Item(index + 1).Left() - dIncrement
-            If iPos < 0 Then iPos = 0
+            dPos = g_TraceCollection.Item(index + 1).Left() - dIncrement
+            If dPos < 0 Then dPos = 0
         Else
-            iPos = g_TraceCollection.Item(index + 1).Left() + dIncrement
-            If iPos > iLength - iPlotLen Then iPos = iLength - iPlotLen
+            dPos = g_TraceCollection.Item(index + 1).Left() + dIncrement
+            If dPos > dLength - dPlotLen Then dPos = dLength - dPlotLen
         End If
 
 
         ' The Double values are converted to Integer when passed to MovePlot2.
-        MovePlot2(index, iPos, iPlotLen)
+        MovePlot2(index, dPos, dPlotLen)
 
     End Sub
 
@@ -396,7 +396,7 @@ Partial Public Class frmGDS
 
         Dim iPlotIndex As Integer
 
-        Dim SelectedPlot As System.Drawing.Color
+        Dim SelectedPlotColor As System.Drawing.Color
 
         Dim li As System.Windows.Forms.ListViewItem
 
@@ -404,7 +404,7 @@ Partial Public Class frmGDS
         If g_iDataCnt = 0 Then Exit Sub
 
         ' The deleted plot's color is kept so it can be given to the freed last slot.
-        SelectedPlot = waveDSO.Plots(g_iSelectPlot).LineColor  'Keep the color of the plot user wants to delete
+        SelectedPlotColor = waveDSO.Plots(g_iSelectPlot).LineColor  'Keep the color of the plot user wants to delete
 
         g_TraceCollection.Remove(g_iSelectPlot + 1)
         cmCH2.MenuItems.Clear()
@@ -432,9 +432,9 @@ Partial Public Class frmGDS
             ' After the loop, iPlotIndex is g_iDataCnt - 1, the last used slot. It is hidden and
             ' takes the deleted color, so that color is reused by the next trace loaded.
             waveDSO.Plots(iPlotIndex).Visible = False
-            waveDSO.Plots(iPlotIndex).LineColor = SelectedPlot
+            waveDSO.Plots(iPlotIndex).LineColor = SelectedPlotColor
             waveDSO.YAxes(0).CustomDivisions(iPlotIndex + 1).LabelVisible = False
-            waveDSO.YAxes(0).CustomDivisions(iPlotIndex + 1).LabelForeColor = SelectedPlot
+            waveDSO.YAxes(0).CustomDivisions(iPlotIndex + 1).LabelForeColor = SelectedPlotColor
         Else
             waveDSO.Plots(g_iSelectPlot).Visible = False
             waveDSO.YAxes(0).CustomDivisions(g_iSelectPlot + 1).LabelVisible = False
