@@ -129,10 +129,10 @@ Public Class CTrace
     Private Sub CreateTrace2(ByVal sRead As String, ByVal parent As Object, Optional ByVal source As Integer = 0)
         Dim startData, idxDelim, lenTraceHdr As Integer
         Dim i, j As Integer
-        Dim idx As Boolean
+        Dim bSingleColumn As Boolean
 
         Dim vPos, scale As Double
-        Dim tmp As String
+        Dim sCH As String
 
         idxDelim = sRead.IndexOf("Waveform Data")
         ' Keeps the marker and the one character after it; the sample text starts on the next
@@ -159,21 +159,21 @@ Public Class CTrace
 
         If source = 0 Then
             ' The third character of the Source value becomes the progress label.
-            tmp = ReadStatusInfo("Source").Substring(2, 1)
+            sCH = ReadStatusInfo("Source").Substring(2, 1)
         Else
-            tmp = source
+            sCH = source
         End If
 
         ' A first comma directly before the line end means one "value," per line, the layout
         ' SaveCSVFile writes from already scaled data, so those values are stored unscaled.
         If (lenTraceHdr - startData) = 1 Then
-            idx = True
+            bSingleColumn = True
         Else
-            idx = False
+            bSingleColumn = False
         End If
 
         Do
-            If idx Then
+            If bSingleColumn Then
                 sLine = r.ReadLine()
                 sTmp = sLine.Trim(","c)
                 If sTmp.Length > 0 Then
@@ -197,9 +197,9 @@ Public Class CTrace
             Else
                 ' Uses the same 25000 threshold that selects thinning below.
                 If m_iSourceDataLen > 25000 Then
-                    parent.SetLMProgress(tmp, (i * 100) / m_iSourceDataLen)
+                    parent.SetLMProgress(sCH, (i * 100) / m_iSourceDataLen)
                 Else
-                    parent.SetProgress(tmp, (i * 100) / m_iSourceDataLen)
+                    parent.SetProgress(sCH, (i * 100) / m_iSourceDataLen)
                 End If
             End If
         Loop
