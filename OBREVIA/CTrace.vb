@@ -294,8 +294,8 @@ Public Class CTrace
         Get
             Return m_iSourcePos
         End Get
-        Set(ByVal posi As Integer)
-            m_iSourcePos = posi
+        Set(ByVal value As Integer)
+            m_iSourcePos = value
         End Set
     End Property
 
@@ -303,8 +303,8 @@ Public Class CTrace
         Get
             Return m_iPos
         End Get
-        Set(ByVal posi As Integer)
-            m_iPos = posi
+        Set(ByVal value As Integer)
+            m_iPos = value
         End Set
     End Property
 
