@@ -8,7 +8,7 @@ Partial Public Class frmGDS
     ''' </summary>
     Private Sub pbRunCmd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbRunCmd.Click
         Dim j As Integer
-        Dim m_cmd As String
+        Dim strCmd As String
 
         ' Without an open port nothing can be sent, so the user is sent to the connection tab.
         If iPortCnt = 0 Then
@@ -38,20 +38,20 @@ Partial Public Class frmGDS
                 ' "CMD 5".
                 If (lsvCmd.Items(j).SubItems(2).Text = "Query" _
                  Or lsvCmd.Items(j).SubItems(2).Text = "Read") Then
-                    m_cmd = lsvCmd.Items(j).SubItems(0).Text
+                    strCmd = lsvCmd.Items(j).SubItems(0).Text
 
-                    g_DSO.SendCmd(m_cmd, True, lsvCmd.Items(j).SubItems(1))
+                    g_DSO.SendCmd(strCmd, True, lsvCmd.Items(j).SubItems(1))
                 ElseIf lsvCmd.Items(j).SubItems(2).Text = "Aut" Then
-                    m_cmd = lsvCmd.Items(j).SubItems(0).Text
+                    strCmd = lsvCmd.Items(j).SubItems(0).Text
 
-                    g_DSO.SendCmd(m_cmd, False, Nothing)
+                    g_DSO.SendCmd(strCmd, False, Nothing)
                 ElseIf lsvCmd.Items(j).SubItems(2).Text = "Set" Then
-                    m_cmd = lsvCmd.Items(j).SubItems(0).Text & " " & lsvCmd.Items(j).SubItems(1).Text
+                    strCmd = lsvCmd.Items(j).SubItems(0).Text & " " & lsvCmd.Items(j).SubItems(1).Text
 
-                    g_DSO.SendCmd(m_cmd, False, Nothing)
+                    g_DSO.SendCmd(strCmd, False, Nothing)
                 ElseIf lsvCmd.Items(j).SubItems(2).Text = "System" Then
-                    m_cmd = lsvCmd.Items(j).SubItems(0).Text
-                    If m_cmd = "#DLY" Then Thread.Sleep(1000)
+                    strCmd = lsvCmd.Items(j).SubItems(0).Text
+                    If strCmd = "#DLY" Then Thread.Sleep(1000)
                 End If
                 lsvCmd.Refresh()
                 lsvCmd.Items(j).ForeColor = Color.Blue
@@ -75,21 +75,21 @@ Partial Public Class frmGDS
     ''' </summary>
     Private Sub treeCmd_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles treeCmd.DoubleClick
         Dim row As Integer
-        Dim m_cmdCnt As Integer
+        Dim iChildCnt As Integer
         Dim strCmd As String
 
         Try
             If treeCmd.SelectedNode.Text = "DSO Command" Then Exit Sub
 
-            m_cmdCnt = treeCmd.SelectedNode.GetNodeCount(True)
+            iChildCnt = treeCmd.SelectedNode.GetNodeCount(True)
 
-            If m_cmdCnt = 0 Then
+            If iChildCnt = 0 Then
 
 
                 pbPut_Click(Nothing, Nothing)
                 Exit Sub
             End If
-            For row = 0 To m_cmdCnt - 1
+            For row = 0 To iChildCnt - 1
                 strCmd = treeCmd.SelectedNode.Nodes(row).Text
                 ReadCmd(strCmd)
                 pbPut_Click(Nothing, Nothing)
@@ -138,7 +138,7 @@ Partial Public Class frmGDS
     ''' the labels keep their old text.
     ''' </summary>
     Private Sub ReadCmd2(ByVal strCmd As String)
-        Dim bTip As Boolean
+        Dim bFind As Boolean
         Dim tagNo As Integer
         Dim xmlReader As New System.Xml.XmlTextReader(g_DSO.getCmdFile)
         ' No resolver, so external entities and DTDs in the command file are not fetched.
@@ -147,7 +147,7 @@ Partial Public Class frmGDS
         ' tagNo holds the last element opened, and the Text case uses it to tell which field the
         ' text belongs to. Max and Min are tracked but never shown.
         tagNo = 0
-        bTip = False
+        bFind = False
         While xmlReader.Read
             Select Case xmlReader.NodeType
 
@@ -175,14 +175,14 @@ Partial Public Class frmGDS
                         Case 0
                             If strCmd = xmlReader.Value Then
                                 lblCmd.Text = xmlReader.Value
-                                bTip = True
+                                bFind = True
                             End If
                         Case 1
-                            If bTip Then
+                            If bFind Then
                                 lblCmdTip.Text = xmlReader.Value
                             End If
                         Case 2
-                            If bTip Then
+                            If bFind Then
                                 lblCmdDes.Text = xmlReader.Value
                                 Exit While
                             End If
@@ -228,19 +228,19 @@ Partial Public Class frmGDS
     ''' "NR5" is left unchanged. Any other Set row goes back to Query with an empty value.
     ''' </summary>
     Private Sub lsvCmd_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lsvCmd.DoubleClick
-        Dim tp, strCmdName As String
+        Dim strType, strCmdName As String
 
-        tp = lsvCmd.FocusedItem.SubItems(2).Text
+        strType = lsvCmd.FocusedItem.SubItems(2).Text
         strCmdName = lsvCmd.FocusedItem.SubItems(0).Text
 
 
-        If tp = "Query" Then
+        If strType = "Query" Then
             ReadCmd(strCmdName)
             If lblCmdTip.Text <> "NR4" Then
                 lsvCmd.FocusedItem.SubItems(1).Text = InputBox("Set Value")
                 lsvCmd.FocusedItem.SubItems(2).Text = "Set"
             End If
-        ElseIf tp = "Set" Then
+        ElseIf strType = "Set" Then
             ' For Set rows the tip is the one loaded by ReadCmd2 when the row was selected.
             If lblCmdTip.Text = "NR6" Then
                 lsvCmd.FocusedItem.SubItems(1).Text = InputBox("Set Value")
@@ -292,20 +292,20 @@ Partial Public Class frmGDS
     End Sub
 
     Private Sub pbDown_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbDown.Click
-        Dim ItemDu As New ListViewItem
+        Dim ItemDown As New ListViewItem
 
         ' The last row never moves down.
         If g_iSelectItem < g_iCmdCnt - 1 Then
-            ItemDu = lsvCmd.Items(g_iSelectItem)
+            ItemDown = lsvCmd.Items(g_iSelectItem)
             ' Unselected first: removing a selected row raises SelectedIndexChanged, which would
             ' set g_iSelectItem to the row taking its place.
             lsvCmd.SelectedItems.Clear()
             lsvCmd.Items.RemoveAt(g_iSelectItem)
-            lsvCmd.Items.Insert(g_iSelectItem + 1, ItemDu)
+            lsvCmd.Items.Insert(g_iSelectItem + 1, ItemDown)
             g_iSelectItem = g_iSelectItem + 1
 
         End If
-        ItemDu = Nothing
+        ItemDown = Nothing
     End Sub
 
     Private Sub lsvCmd_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles lsvCmd.LostFocus
