@@ -939,50 +939,50 @@ Partial Public Class frmGDS
     ''' text that cannot be parsed is returned unchanged.
     ''' </summary>
     Private Function ToUnit(ByVal sIn As String, ByVal u As UnitType) As String
-        Dim l, m, i As Integer
-        Dim num As Double
-        Dim str As String
+        Dim iPosE, m, iExp As Integer
+        Dim dMantissa As Double
+        Dim strUnit As String
 
         ToUnit = ""
-        str = ""
+        strUnit = ""
         Try
             Select Case u
                 Case UnitType.g_Freq
-                    str = "Hz"
+                    strUnit = "Hz"
                 Case UnitType.g_Sec
-                    str = "Sec"
+                    strUnit = "Sec"
                 Case UnitType.g_Vol
-                    str = "V"
+                    strUnit = "V"
             End Select
-            l = sIn.LastIndexOf("E")
+            iPosE = sIn.LastIndexOf("E")
             m = sIn.Length
-            num = sIn.Substring(0, l)
-            i = sIn.Substring(l + 1)
+            dMantissa = sIn.Substring(0, iPosE)
+            iExp = sIn.Substring(iPosE + 1)
 
 
-            If i >= 6 Then
-                num = num * (10 ^ (i - 6))
-                ToUnit = Format(num, "0.00") & "M" & str
+            If iExp >= 6 Then
+                dMantissa = dMantissa * (10 ^ (iExp - 6))
+                ToUnit = Format(dMantissa, "0.00") & "M" & strUnit
                 Exit Function
-            ElseIf i >= 3 And i < 6 Then
-                num = num * (10 ^ (i - 3))
-                ToUnit = Format(num, "0.00") & "k" & str
+            ElseIf iExp >= 3 And iExp < 6 Then
+                dMantissa = dMantissa * (10 ^ (iExp - 3))
+                ToUnit = Format(dMantissa, "0.00") & "k" & strUnit
                 Exit Function
-            ElseIf i >= 0 And i < 3 Then
-                num = num * (10 ^ (i))
-                ToUnit = Format(num, "0.00") & str
+            ElseIf iExp >= 0 And iExp < 3 Then
+                dMantissa = dMantissa * (10 ^ (iExp))
+                ToUnit = Format(dMantissa, "0.00") & strUnit
                 Exit Function
-            ElseIf i >= -3 And i < 0 Then
-                num = num * (10 ^ (i + 3))
-                ToUnit = Format(num, "0.00") & "m" & str
+            ElseIf iExp >= -3 And iExp < 0 Then
+                dMantissa = dMantissa * (10 ^ (iExp + 3))
+                ToUnit = Format(dMantissa, "0.00") & "m" & strUnit
                 Exit Function
-            ElseIf i >= -6 And i < -3 Then
-                num = num * (10 ^ (i + 6))
-                ToUnit = Format(num, "0.00") & "u" & str
+            ElseIf iExp >= -6 And iExp < -3 Then
+                dMantissa = dMantissa * (10 ^ (iExp + 6))
+                ToUnit = Format(dMantissa, "0.00") & "u" & strUnit
                 Exit Function
-            ElseIf i >= -9 And i < -6 Then
-                num = num * (10 ^ (i + 9))
-                ToUnit = Format(num, "0.00") & "n" & str
+            ElseIf iExp >= -9 And iExp < -6 Then
+                dMantissa = dMantissa * (10 ^ (iExp + 9))
+                ToUnit = Format(dMantissa, "0.00") & "n" & strUnit
                 Exit Function
 
             End If
