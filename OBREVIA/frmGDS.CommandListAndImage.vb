@@ -905,20 +905,20 @@ Partial Public Class frmGDS
     ''' </summary>
     Private Function GetFileSize(ByVal lFileSize As Long) As String
         Dim nSize As Long
-        Dim LengthP As String
+        Dim strSize As String
 
         nSize = lFileSize \ 1024
         If nSize < 1 Then
-            LengthP = lFileSize.ToString & " Byte"
+            strSize = lFileSize.ToString & " Byte"
         Else
             nSize = lFileSize \ (1024 * 1024)
             If nSize < 1 Then
-                LengthP = (lFileSize / 1024).ToString & " KB"
+                strSize = (lFileSize / 1024).ToString & " KB"
             Else
-                LengthP = (lFileSize / (1024 * 1024)).ToString & " M"
+                strSize = (lFileSize / (1024 * 1024)).ToString & " M"
             End If
         End If
-        Return LengthP
+        Return strSize
     End Function
 
     Private Sub tmData_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmData.Tick
