@@ -665,11 +665,9 @@ Partial Public Class frmGDS
 
     End Sub
     Private Function getWindowsVersion() As Integer
-        Dim wv As Integer
         Dim os As OperatingSystem = System.Environment.OSVersion
         ' Sums the major and minor version numbers, e.g. 6.1 gives 7.
-        wv = os.Version.Major + os.Version.Minor
-        Return wv
+        Return os.Version.Major + os.Version.Minor
     End Function
     Private Function IsWin7() As Boolean
         Dim bWV As Boolean
