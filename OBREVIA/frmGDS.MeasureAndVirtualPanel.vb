@@ -10,16 +10,16 @@ Partial Public Class frmGDS
 #Region "MeasurementTrace"
 
     Private Sub pbSaveAsTxt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pbSaveAsTxt.Click
-        Dim w As Boolean
+        Dim bRun As Boolean
         Dim str As StreamWriter = Nothing
         Try
             If Me.bWorking = True Then
-                w = True
+                bRun = True
             Else
-                w = False
+                bRun = False
             End If
             ' Clearing the flags and then calling Join blocks the UI thread until ReadThread ends.
-            ' This keeps the thread off the DSO connection while this handler opens it. w
+            ' This keeps the thread off the DSO connection while this handler opens it. bRun
             ' remembers whether to restart reading afterwards.
             If Me.bWorking = True Then
                 bRead = False
@@ -76,7 +76,7 @@ Partial Public Class frmGDS
         End Try
 
         ' Reading is restarted on every way out: a save, a cancelled dialog and an error.
-        If w = True Then
+        If bRun = True Then
             Me.bRead = True
             Me.bWorking = True
             Me.pbRead_Click(Nothing, Nothing)
@@ -85,12 +85,12 @@ Partial Public Class frmGDS
     End Sub
 
     Private Sub pbCopyTxt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pbCopyTxt.Click
-        Dim w As Boolean
+        Dim bRun As Boolean
         Try
             If Me.bWorking = True Then
-                w = True
+                bRun = True
             Else
-                w = False
+                bRun = False
             End If
             If Me.bWorking = True Then
                 bRead = False
@@ -126,7 +126,7 @@ Partial Public Class frmGDS
             Clipboard.SetDataObject(s, True)
             Me.g_DSO.Close()
 
-            If w = True Then
+            If bRun = True Then
                 Me.bRead = True
                 Me.bWorking = True
                 Me.pbRead_Click(Nothing, Nothing)
@@ -136,7 +136,7 @@ Partial Public Class frmGDS
             ' The scope is closed and reading restarted on failure too, so a failed copy does not
             ' leave the connection open or continuous reading stopped.
             Me.g_DSO.Close()
-            If w = True Then
+            If bRun = True Then
                 Me.bRead = True
                 Me.bWorking = True
                 Me.pbRead_Click(Nothing, Nothing)
@@ -149,12 +149,12 @@ Partial Public Class frmGDS
 #Region "EmailWaveForm"
 
     Private Sub pbCopyImg_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pbCopyImg.Click
-        Dim w As Boolean
+        Dim bRun As Boolean
         Try
             If Me.bWorking = True Then
-                w = True
+                bRun = True
             Else
-                w = False
+                bRun = False
             End If
             If Me.bWorking = True Then
                 bRead = False
@@ -169,14 +169,14 @@ Partial Public Class frmGDS
             Me.g_DSO.Close()
             Clipboard.SetDataObject(bmpImg, True)
 
-            If w = True Then
+            If bRun = True Then
                 Me.bRead = True
                 Me.bWorking = True
                 Me.pbRead_Click(Nothing, Nothing)
             End If
 
         Catch ex As Exception
-            If w = True Then
+            If bRun = True Then
                 Me.bRead = True
                 Me.bWorking = True
                 Me.pbRead_Click(Nothing, Nothing)
