@@ -11,7 +11,7 @@ Partial Public Class frmGDS
 
     Private Sub pbSaveAsTxt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pbSaveAsTxt.Click
         Dim bRun As Boolean
-        Dim str As StreamWriter = Nothing
+        Dim writer As StreamWriter = Nothing
         Try
             If Me.bWorking = True Then
                 bRun = True
@@ -34,10 +34,10 @@ Partial Public Class frmGDS
             Dim i As Integer
             Dim sC As String
             Dim s As String
-            Dim u As String
+            Dim strFileName As String
 
-            u = dlgSave.FileName
-            If u.Length = 0 Then
+            strFileName = dlgSave.FileName
+            If strFileName.Length = 0 Then
                 Exit Try
             End If
 
@@ -64,14 +64,14 @@ Partial Public Class frmGDS
                 s = s + "Vpp:" + ToUnit(Me.g_DSO.SendCmd(":MEAS:VPP", True).Trim(), UnitType.g_Vol) + Chr(0) + Chr(0) + Chr(0) + vbCrLf
             Next
             ' ASCII encoding; any character outside ASCII is written as "?".
-            str = New StreamWriter(u, False, System.Text.Encoding.ASCII)
-            str.Write(s)
-            str.Close()
+            writer = New StreamWriter(strFileName, False, System.Text.Encoding.ASCII)
+            writer.Write(s)
+            writer.Close()
             Me.g_DSO.Close()
 
         Catch ex As Exception
             MessageBox.Show(ex.Message)
-            If Not str Is Nothing Then str.Close()
+            If Not writer Is Nothing Then writer.Close()
             Me.g_DSO.Close()
         End Try
 
@@ -345,9 +345,9 @@ Partial Public Class frmGDS
                 Exit Sub
             End If
 
-            Dim str As New StreamReader(sFn, System.Text.Encoding.ASCII)
-            Dim s As String = str.ReadToEnd
-            str.Close()
+            Dim reader As New StreamReader(sFn, System.Text.Encoding.ASCII)
+            Dim s As String = reader.ReadToEnd
+            reader.Close()
 
             ' Lines are split on CRLF only, so a file with bare LF line ends is read as one line.
             ' Empty lines are skipped.
