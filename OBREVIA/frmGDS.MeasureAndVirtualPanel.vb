@@ -626,7 +626,7 @@ Partial Public Class frmGDS
         Dim y As Integer = e.Location.Y
         Dim sCmd As String = ""
         Dim sKey As String
-        Dim sDiv As String
+        Dim sSub As String
 
         Dim sRes As String = GetVP(x, y)
 
@@ -635,12 +635,12 @@ Partial Public Class frmGDS
             ' multiplier passed to ReadVPCmd. An empty result sends nothing and clears lblMsg.
             Dim sListRes() As String = Split(sRes, ",")
             sKey = sListRes(0)
-            sDiv = sListRes(1)
+            sSub = sListRes(1)
             If sListRes.Length = 2 Then
-                sCmd = ReadVPCmd(xmlNav, sKey, sDiv)
+                sCmd = ReadVPCmd(xmlNav, sKey, sSub)
             Else
                 Dim iDiv As Integer = CInt(sListRes(2))
-                sCmd = ReadVPCmd(xmlNav, sKey, sDiv, iDiv)
+                sCmd = ReadVPCmd(xmlNav, sKey, sSub, iDiv)
             End If
         End If
         lblMsg.Text = sCmd
