@@ -13,7 +13,7 @@ Partial Public Class frmGDS
     Private Sub Read2KALongData()
         Dim i As Integer
         Dim bLMEnable(3) As Boolean
-        Dim bTrackingCursor As Boolean
+        Dim bReady As Boolean
         Dim dblSignalData(4000000) As Double
         Dim item As CheckBox
         Dim arraynew As ArrayList = New ArrayList
@@ -24,7 +24,7 @@ Partial Public Class frmGDS
         Dim iDataLen, iLength, iPos As Integer
         Dim strSignalLMInfo, sCH, strCmd As String
         sCH = ""
-        bTrackingCursor = False
+        bReady = False
         ' DSO2KA2H, FW2KA2H and the DSO200 are handled as two-channel models; every other type
         ' as four-channel.
         If g_DSO.getDSOType = DSOType.DSO2KA2H Or g_DSO.getDSOType = DSOType.FW2KA2H Or g_DSO.getDSOType = DSOType.DSO200 Then
@@ -47,8 +47,8 @@ Partial Public Class frmGDS
 
                 ' If a channel is not ready, only a message is shown and the loop moves on; the
                 ' read below still runs for every checked channel.
-                bTrackingCursor = g_DSO.CheckLongDataStatus(i + 1, 10)
-                If bTrackingCursor Then
+                bReady = g_DSO.CheckLongDataStatus(i + 1, 10)
+                If bReady Then
                     Continue For
                 Else
                     MessageBox.Show("Raw data is not ready!")
@@ -94,7 +94,7 @@ Partial Public Class frmGDS
     Private Sub ReadLongData()
         Dim i As Integer
         Dim bLMEnable(3) As Boolean
-        Dim bTrackingCursor As Boolean
+        Dim bLongMemory As Boolean
         Dim bCheckAcq As Boolean
         Dim dblSignalData(2000000) As Double
         Dim dblSignalData1(2000000) As Double
@@ -106,9 +106,9 @@ Partial Public Class frmGDS
         Dim iPos As Integer
         Dim strSignalLMInfo, sCH As String
         If g_DSO.IsLongMemory = True Then
-            bTrackingCursor = True
+            bLongMemory = True
         Else
-            bTrackingCursor = False
+            bLongMemory = False
         End If
         Traces = New Collection
         g_DSO.Open(g_iSelectDSO)
@@ -142,7 +142,7 @@ Partial Public Class frmGDS
         Next
 
         Dim strCmd As String
-        If bTrackingCursor = True Then
+        If bLongMemory = True Then
             If g_iTrig = 0 Then
                 strCmd = ":SING"
                 g_DSO.SendCmd(strCmd, False)
@@ -162,7 +162,7 @@ Partial Public Class frmGDS
                 If bLMEnable(i) Then
                     sCH = (i + 1).ToString
                     If i = 0 Then
-                        If bTrackingCursor Then
+                        If bLongMemory Then
                             bCheckAcq = False
                             Dim iret As Integer = 0
                             ' Polls every second until the acquisition status query returns
@@ -173,14 +173,14 @@ Partial Public Class frmGDS
                                 Threading.Thread.Sleep(1000)
                             End While
                         End If
-                        If bTrackingCursor Then
+                        If bLongMemory Then
                             iLength = g_DSO.ReadLongData(sCH, dblSignalData)
                         Else
                             iLength = g_DSO.ReadData(sCH, dblSignalData)
                         End If
                         Traces.Add(dblSignalData)
                     Else
-                        If bTrackingCursor Then
+                        If bLongMemory Then
                             bCheckAcq = False
 
                             ' The second channel uses its own buffer, so the CH1 and CH2 traces
@@ -195,7 +195,7 @@ Partial Public Class frmGDS
                     iCHRead = iCHRead + 1
                     sCH = (i + 1).ToString
                     iPos = g_DSO.ReadCHPos(sCH)
-                    strSignalLMInfo = ReadDSOStatus2(sCH, bTrackingCursor, iLength)
+                    strSignalLMInfo = ReadDSOStatus2(sCH, bLongMemory, iLength)
                     If i = 0 Then
                         Trace = New CTrace(iLength, 0, 0, iPos, strSignalLMInfo, dblSignalData)
                         PlotLMCH(Trace)
