@@ -16,11 +16,11 @@ Partial Public Class frmGDS
         Dim bReady As Boolean
         Dim dblSignalData(4000000) As Double
         Dim item As CheckBox
-        Dim arraynew As ArrayList = New ArrayList
-        arraynew.Add(cbLMCH1)
-        arraynew.Add(cbLMCH2)
-        arraynew.Add(cbLMCH3)
-        arraynew.Add(cbLMCH4)
+        Dim cbLMCH As ArrayList = New ArrayList
+        cbLMCH.Add(cbLMCH1)
+        cbLMCH.Add(cbLMCH2)
+        cbLMCH.Add(cbLMCH3)
+        cbLMCH.Add(cbLMCH4)
         Dim iDataLen, iLength, iPos As Integer
         Dim strSignalLMInfo, sCH, strCmd As String
         sCH = ""
@@ -33,7 +33,7 @@ Partial Public Class frmGDS
             iLength = 4
         End If
         For i = 0 To iLength - 1
-            item = arraynew.Item(i)
+            item = cbLMCH.Item(i)
             If item.Checked Then
                 sCH = (i + 1).ToString
                 strCmd = ":CHAN" & sCH & ":DISP ON"
@@ -42,7 +42,7 @@ Partial Public Class frmGDS
         Next
 
         For i = 0 To iLength - 1
-            item = arraynew.Item(i)
+            item = cbLMCH.Item(i)
             If item.Checked Then
 
                 ' If a channel is not ready, only a message is shown and the loop moves on; the
@@ -61,7 +61,7 @@ Partial Public Class frmGDS
         g_DSO.SendCmd(strCmd, False)
 
         For i = 0 To iLength - 1
-            item = arraynew.Item(i)
+            item = cbLMCH.Item(i)
             If item.Checked Then
                 strSignalLMInfo = ""
                 sCH = (i + 1).ToString
@@ -82,7 +82,7 @@ Partial Public Class frmGDS
         pbSave.Enabled = True
         pbDelete.Enabled = True
         For i = 0 To iLength - 1
-            item = arraynew.Item(i)
+            item = cbLMCH.Item(i)
 
             item.Enabled = True
         Next
@@ -227,24 +227,24 @@ Partial Public Class frmGDS
 
     Sub SetLMProgress(ByVal sCH As String, ByVal per As Integer)
         Dim item As ProgressBar
-        Dim arraynew As ArrayList = New ArrayList
+        Dim pBarCH As ArrayList = New ArrayList
         ' Tab index 4 is the long-memory tab. On any other tab, "5" selects pBarLA.
         If tabDSO.SelectedIndex = 4 Then
-            arraynew.Add(pBarLMCH1)
-            arraynew.Add(pBarLMCH2)
-            arraynew.Add(pBarLMCH3)
-            arraynew.Add(pBarLMCH4)
+            pBarCH.Add(pBarLMCH1)
+            pBarCH.Add(pBarLMCH2)
+            pBarCH.Add(pBarLMCH3)
+            pBarCH.Add(pBarLMCH4)
         Else
-            arraynew.Add(pBarLACH1)
-            arraynew.Add(pBarLACH2)
-            arraynew.Add(pBarLACH3)
-            arraynew.Add(pBarLACH4)
-            arraynew.Add(Me.pBarLA)
+            pBarCH.Add(pBarLACH1)
+            pBarCH.Add(pBarLACH2)
+            pBarCH.Add(pBarLACH3)
+            pBarCH.Add(pBarLACH4)
+            pBarCH.Add(Me.pBarLA)
         End If
 
         ' sCH must be a channel number from "1" up to the number of bars listed, or the lookup
         ' throws.
-        item = arraynew.Item(CInt(sCH) - 1)
+        item = pBarCH.Item(CInt(sCH) - 1)
         ' ProgressBar.Value throws ArgumentOutOfRangeException outside its Minimum..Maximum.
         item.Value = per
     End Sub
@@ -662,13 +662,13 @@ Partial Public Class frmGDS
         Dim sSource As String
         Dim iCHIndex, iCHNum As Integer
         Dim pbCH As Button
-        Dim arraynew As ArrayList = New ArrayList
+        Dim pbLMCH As ArrayList = New ArrayList
         iCHNum = 0
         iCHIndex = 0
-        arraynew.Add(pbLMCH1)
-        arraynew.Add(pbLMCH2)
-        arraynew.Add(pbLMCH3)
-        arraynew.Add(pbLMCH4)
+        pbLMCH.Add(pbLMCH1)
+        pbLMCH.Add(pbLMCH2)
+        pbLMCH.Add(pbLMCH3)
+        pbLMCH.Add(pbLMCH4)
         'Get attributes from trace
 
         dblSampleTime = trace.ReadStatusInfo("Sampling Period")
@@ -682,7 +682,7 @@ Partial Public Class frmGDS
         ' plot index 1.
         iCHNum = CInt(sSource.Remove(0, 2))
         iCHIndex = iCHNum - 1
-        pbCH = arraynew.Item(iCHIndex)
+        pbCH = pbLMCH.Item(iCHIndex)
 
         yMax = trace.m_dSource(0)
         yMin = trace.m_dSource(0)
