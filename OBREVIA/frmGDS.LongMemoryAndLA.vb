@@ -344,7 +344,7 @@ Partial Public Class frmGDS
         Dim j, k As Integer
         Dim xMin, xMax As Double
         Dim dblDivision, dblSamplePeriod As Double
-        Dim g_iCurJ As Integer
+        Dim iCurJ As Integer
         Dim iRaw As Integer
         Dim dblData(1000001) As Double
         dblSamplePeriod = trace.ReadStatusInfo("Sampling Period")
@@ -352,12 +352,12 @@ Partial Public Class frmGDS
         Dim iLALen As Integer = trace.ReadStatusInfo("Memory Length")
         Dim dblHPos As Double = trace.ReadStatusInfo("Horizontal Position")
         Dim sDisp As String = trace.ReadStatusInfo("Display")
-        g_iCurJ = 0
+        iCurJ = 0
         ' The x span is centred on the horizontal position. For example, 1000 samples at 1e-6 s
         ' with position 0 give -0.0005 to 0.0005.
         xMin = -1 * (iLALen * dblSamplePeriod / 2) + dblHPos
         xMax = iLALen * dblSamplePeriod / 2 + dblHPos
-        If g_iCurJ = 0 Then
+        If iCurJ = 0 Then
             XLA.Range = New Range(xMin, xMax)
         End If
 
