@@ -307,19 +307,19 @@ Partial Public Class frmGDS
 
     Private Sub WriteLAPos(ByVal sLAs() As String)
         Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
-        Dim str1 As String = ""
+        Dim sLAPos As String = ""
         Dim i As Integer
         ' The entries are joined with commas, so an entry containing a comma would split into two
         ' on reading. sLAs needs at least one element.
         For i = 0 To sLAs.Length - 2
-            str1 = str1 & sLAs(i) & ","
+            sLAPos = sLAPos & sLAs(i) & ","
         Next
-        str1 = str1 & sLAs(sLAs.Length - 1)
+        sLAPos = sLAPos & sLAs(sLAs.Length - 1)
         ' Without LA.dat (InitLA could not make it) the positions stay in g_LAPos only.
         If Not File.Exists(Application.StartupPath & "\LA.dat") Then Exit Sub
 
         Using fs As FileStream = File.Open(Application.StartupPath & "\LA.dat", FileMode.Open)
-            formatter.Serialize(fs, str1)
+            formatter.Serialize(fs, sLAPos)
         End Using
     End Sub
 
