@@ -746,27 +746,27 @@ Partial Public Class frmGDS
 
 #Region "Long memory graph UI operation"
     Private Sub pbCursor_Click(sender As System.Object, e As System.EventArgs) Handles pbCursor.Click
-        Dim sglTmp, sglTmp1 As Double
-        sglTmp = waveLongMemory.XAxes(0).Range.Maximum
-        sglTmp1 = waveLongMemory.XAxes(0).Range.Minimum
+        Dim dblXMax, dblXMin As Double
+        dblXMax = waveLongMemory.XAxes(0).Range.Maximum
+        dblXMin = waveLongMemory.XAxes(0).Range.Minimum
         waveLongMemory.InteractionModeDefault = CType(0, GraphDefaultInteractionMode)
         If waveLongMemory.Plots(0).Visible = True Then
             ' The cursors go at 25% and 75% of the visible x range. For a range of 0 to 8, they
             ' sit at 2 and 6.
-            waveLongMemory.Cursors(0).XPosition = sglTmp1 + 0.25 * (sglTmp - sglTmp1)
+            waveLongMemory.Cursors(0).XPosition = dblXMin + 0.25 * (dblXMax - dblXMin)
             waveLongMemory.Cursors(0).Visible = True
         End If
         If waveLongMemory.Plots(1).Visible = True Then
-            waveLongMemory.Cursors(1).XPosition = sglTmp1 + 0.75 * (sglTmp - sglTmp1)
+            waveLongMemory.Cursors(1).XPosition = dblXMin + 0.75 * (dblXMax - dblXMin)
             waveLongMemory.Cursors(1).Visible = True
         End If
         If waveLongMemory.Plots(1).Visible = True And waveLongMemory.Plots(0).Visible = True Then
             lblDelta.Visible = True
-            Dim sglMath As Double
+            Dim dblDelta As Double
             ' The delta is cursor 0 minus cursor 1, so it is negative in the default layout. For
             ' example, -4 shows as "-4.000000E+000".
-            sglMath = waveLongMemory.Cursors(0).XPosition - waveLongMemory.Cursors(1).XPosition
-            lblDelta.Text = String.Format("{0:E}", sglMath)
+            dblDelta = waveLongMemory.Cursors(0).XPosition - waveLongMemory.Cursors(1).XPosition
+            lblDelta.Text = String.Format("{0:E}", dblDelta)
             lblDelta.Visible = True
         Else
             lblDelta.Visible = False
