@@ -920,9 +920,7 @@ Partial Public Class frmGDS
     End Function
 
     Private Sub tmData_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmData.Tick
-        Dim sTime As String
-        sTime = Now.ToString
-        lblClock.Text = sTime
+        lblClock.Text = Now.ToString
     End Sub
 
     Private Sub frmGDS_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
