@@ -6,4 +6,16 @@ set -euo pipefail
 cd "$(dirname "$0")"
 dotnet build OBREVIA.slnx
 export MONO_IOMAP=all LD_PRELOAD="$PWD/stubs/ScopeSim/ptyfix.so"
-xvfb-run -a -s "-screen 0 1280x1024x24" dotnet test tests/OBREVIA.Tests --no-build "$@"
+# Under Mono the test host now and then aborts on a corrupted native heap; without Mono's gdb
+# backtrace that abort ends the host at once instead of hanging it. A run whose host crashed, not
+# one with a failed test, is run once more.
+export MONO_DEBUG=no-gdb-backtrace
+log=$(mktemp)
+trap 'rm -f "$log"' EXIT
+for attempt in 1 2; do
+    if xvfb-run -a -s "-screen 0 1280x1024x24" dotnet test tests/OBREVIA.Tests --no-build "$@" 2>&1 | tee "$log"; then
+        exit 0
+    fi
+    grep -q "Test host process crashed" "$log" || exit 1
+done
+exit 1
