@@ -7,8 +7,8 @@ cd "$(dirname "$0")"
 dotnet build OBREVIA.slnx
 export MONO_IOMAP=all LD_PRELOAD="$PWD/stubs/ScopeSim/ptyfix.so"
 # Under Mono the test host now and then aborts on a corrupted native heap; without Mono's gdb
-# backtrace that abort ends the host at once instead of hanging it. A run whose host crashed, not
-# one with a failed test, is run once more.
+# backtrace that abort ends the host at once instead of hanging it. A run whose host crashed, or
+# whose tests could not open the virtual display, not one with a failed test, is run once more.
 export MONO_DEBUG=no-gdb-backtrace
 log=$(mktemp)
 trap 'rm -f "$log"' EXIT
@@ -16,6 +16,6 @@ for attempt in 1 2; do
     if xvfb-run -a -s "-screen 0 1280x1024x24" dotnet test tests/OBREVIA.Tests --no-build "$@" 2>&1 | tee "$log"; then
         exit 0
     fi
-    grep -q "Test host process crashed" "$log" || exit 1
+    grep -qE "Test host process crashed|Could not open display" "$log" || exit 1
 done
 exit 1
