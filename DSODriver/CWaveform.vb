@@ -167,7 +167,6 @@ Public Class CWaveform
 
 
     Public Function SaveToFile(ByVal sFile As String) As Boolean
-        Dim iCh, iResult As Int32
         ' False overwrites any existing file. ASCII encoding turns non-ASCII characters into "?".
         Dim wr As StreamWriter = New StreamWriter(sFile, False, System.Text.Encoding.ASCII)
         'create data  file
